@@ -4,7 +4,6 @@ Imports Syvoza.slConnect
 Imports Syvoza.slTools
 
 Partial Public Module Analyse
-    Private Const cst_Fourn_RowAutreFourn As Integer = 158 'ligne à partir de laquelle une agrégation est faite sur des fournisseurs
 
     Public Sub CreateSheets(ByVal book As C1XLBook)
         Dim iSheet As Integer

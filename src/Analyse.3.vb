@@ -4,6 +4,52 @@ Imports Syvoza.slConnect.defs
 
 Partial Public Module Analyse
 
+    Public Sub RepartStocksCateg()
+        Using mydb As New extZalriNoDataClassesDataContext(gTxMgr.cx)
+            Dim curSheet As XLSheet
+            ' Value is quantity times average purchase price, as for the suppliers.
+            Dim rs = From s In mydb.StockMag
+                     Join a In mydb.Article
+                        On s.idArt Equals a.id
+                     Join m In mydb.Model
+                        On a.idMod Equals m.id
+                     Join c In mydb.SousCategorie
+                        On m.idSCat Equals c.id
+                     Where s.idArt <> 0
+                     Group By s.idMag, c.idCat
+                              Into volume = Sum(s.quantite),
+                                   montant = Sum(s.quantite * s.prixAchatMoy)
+
+            With dvMag
+                'Boucle sur les magasins
+                For ilm As Integer = 0 To .Count - 1
+                    Application.DoEvents()
+                    Dim currEq As Integer = .Item(ilm).Item("id")
+                    curSheet = myCategBook.Sheets(ilm)
+                    If cfg.critStr.Length = 0 Then
+                        For Each cl In (From x In rs Where x.idMag = currEq)
+                            AddStockCateg(curSheet, cl.idCat, cl.volume, cl.montant)
+                        Next
+                    Else
+                        For Each stk In mydb.BRARERA_RepartStockCat(gDBConfigMgr.userId, currEq)
+                            AddStockCateg(curSheet, stk.idCat, stk.Quantite.GetValueOrDefault, stk.Montant.GetValueOrDefault)
+                        Next
+                    End If
+                Next
+            End With
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Adds to the category row, so categories sharing a row (21 and 22, and every unmapped one on
+    ''' row 44) are summed.
+    ''' </summary>
+    Private Sub AddStockCateg(ByVal curSheet As XLSheet, ByVal idCat As Integer, ByVal volume As Double, ByVal montant As Double)
+        Dim LC As Integer = GetCategLine(idCat)
+        curSheet(LC, cst_Col_StockVol).Value = CDbl(curSheet(LC, cst_Col_StockVol).Value) + volume
+        curSheet(LC, cst_Col_StockMontant).Value = CDbl(curSheet(LC, cst_Col_StockMontant).Value) + montant
+    End Sub
+
     Public Sub RepartStocksFourn()
         Using mydb As New extZalriNoDataClassesDataContext(gTxMgr.cx)
             Dim curSheet As XLSheet

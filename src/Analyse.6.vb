@@ -78,7 +78,7 @@ Partial Public Module Analyse
                     totCA = 0
                     totMarge = 0
                     For Each sv In From s In y Where s.idMag = gidMag And CInt(s.idVendeur) = gidVend
-                        pos = get_GetCategLine(sv.idCat)
+                        pos = GetCategLine(sv.idCat)
                         ' On error a message is shown, and that category counts in neither total.
                         Try
                             If pos = cst_Cat_RowAutreCateg Then

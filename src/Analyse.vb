@@ -100,7 +100,7 @@ Partial Public Module Analyse
 #End Region
 
     Public Sub StartAnalyse()
-        SetupAnalyse()
+        If Not SetupAnalyse() Then Exit Sub
 
         Dim frm As New frmStatus()
         frm.Show("Initialisation ...")
@@ -152,7 +152,7 @@ Partial Public Module Analyse
             myFournBook.Save(outputFourn)
 
             frm.Hide()
-            If (SyvozaMessage.Show("Analyse terminée.", "Voulez-vous ouvrir les fichiers ?", "Analyse", SyvozaMessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
+            If (SyvozaMessage.Show("Analyse terminée.", "Voulez-vous ouvrir les fichiers ?", "Analyse", SyvozaMessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.OK) Then
                 Diagnostics.Process.Start(outputFourn)
                 Diagnostics.Process.Start(outputCateg)
             End If
@@ -165,7 +165,7 @@ Partial Public Module Analyse
         End Try
     End Sub
 
-    Public Sub SetupAnalyse()
+    Public Function SetupAnalyse() As Boolean
 
 
         'alimente le conversion ligne catégorie
@@ -215,7 +215,7 @@ Partial Public Module Analyse
             frm.CritList = cfg.critList
 
             If (frm.ShowDialog() <> Windows.Forms.DialogResult.OK) Then
-                Return
+                Return False
             End If
 
             cfg.StartDateN = frm.StartDateN
@@ -231,20 +231,22 @@ Partial Public Module Analyse
         ' The first selection defines the chain-wide store set, and the second defines the stores
         ' to analyse.
         If (Not (gMagSelector.SelectMultiElem("Magasins de la chaine"))) Then
-            Return
+            Return False
         End If
 
+        chaineMagList.Clear()
         For i As Int32 = 0 To gMagSelector.SelectedElemList().Count - 1
             chaineMagList.Add(CInt(gMagSelector.SelectedElemList()(i)("id")))
         Next
 
         If (Not (gMagSelector.SelectMultiElem("Magasins à analyser"))) Then
-            Return
+            Return False
         End If
 
         dvMag = gMagSelector.SelectedElemList()
+        Return True
 
-    End Sub
+    End Function
 
     Public Sub SetTitles(ByVal book As C1.C1Excel.C1XLBook)
         Dim s As C1.C1Excel.XLSheet = book.Sheets(0)

@@ -45,7 +45,7 @@ Partial Public Module GPS
                      Into PV = Sum(v.quantite * v.prixVente), PA = Sum(v.quantite * v.prixAchat))
 
         For m = 0 To numberOfMonth - 1
-            Dim cm = startDate.Month + m
+            Dim cm = startDate.AddMonths(m).Month
             ' Each month takes a block of eight columns starting at n: n and n+1 for last year,
             ' n+2 and n+3 for goals, n+4 and n+5 for the current period. For example, the third
             ' month (m = 2) starts at column 17.
@@ -134,5 +134,12 @@ Partial Public Module GPS
     End Sub
 
 
+
+    ''' <summary>
+    ''' The category id that carries the GPS line of idCat: itself when it has a line, else -1.
+    ''' </summary>
+    Private Function CatUniq(ByVal idCat As Integer) As Integer
+        Return If(CategLines.ContainsKey(idCat), idCat, -1)
+    End Function
 
 End Module

@@ -31,7 +31,7 @@ Partial Public Module GPS
                         Group By Month = v.date.Month, m.idFourn Into volume = Sum(v.quantite), PV = Sum(v.quantite * v.prixVente), PA = Sum(v.quantite * v.prixAchat)
 
         For Month As Integer = 0 To numberOfMonth - 1
-            Dim monthLy As Integer = startDate.Month + Month
+            Dim monthLy As Integer = startDate.AddMonths(Month).Month
             ' Each month uses a block of 8 columns: share and margin last year, then target,
             ' expected margin, then share and markup this year. Month 2 starts at column 17.
             Dim col As Integer = 1 + Month * 8
@@ -111,6 +111,78 @@ Partial Public Module GPS
 
         Next
 
+    End Sub
+#End Region
+
+#Region "2ème tableau : stocks"
+    ''' <summary>
+    ''' Table 2 of the categories, from row cst_RowT2_CatFirstRowDiff below each category line, with
+    ''' the total at cst_RowT2_CatTotal.
+    ''' </summary>
+    Private Sub T2Categ(ByVal idMag As Integer)
+        T2(idMag, sheetCateg, Function(idCat, idFourn) If(GetCategLine(CatUniq(idCat)) = -1, -1, GetCategLine(CatUniq(idCat)) + cst_RowT2_CatFirstRowDiff), cst_RowT2_CatTotal)
+    End Sub
+
+    ''' <summary>
+    ''' Table 2 of the suppliers, below table 1: its title cst_RowT2_TitleFourn rows and its lines
+    ''' cst_RowT2_FournFirstRowDiff rows further down than the supplier count.
+    ''' </summary>
+    Private Sub T2Fourn(ByVal idMag As Integer)
+        Dim shift As Integer = FournLines.Count + cst_RowT2_FournFirstRowDiff
+        sheetFourn(FournLines.Count + cst_RowT2_TitleFourn, cst_ColFournLabels).Value = "Stocks"
+        For Each kvp As KeyValuePair(Of Integer, Integer) In FournLines
+            sheetFourn(kvp.Value + shift, cst_ColFournLabels).Value = sheetFourn(kvp.Value, cst_ColFournLabels).Value
+        Next
+        T2(idMag, sheetFourn, Function(idCat, idFourn) If(GetFournLine(idFourn) = -1, -1, GetFournLine(idFourn) + shift), -1)
+    End Sub
+
+    ''' <summary>
+    ''' Writes the stock value of the models with critN and with crit2, the average purchase price of
+    ''' critN, the stock on order of crit3 (amount and quantity) and the stock of critNP1, on the row
+    ''' that rowOf gives for a category and a supplier (-1: no row), and their total on totalRow.
+    ''' </summary>
+    Private Sub T2(ByVal idMag As Integer, ByVal sheet As XLSheet, ByVal rowOf As Func(Of Integer, Integer, Integer), ByVal totalRow As Integer)
+        Dim quantites As New Dictionary(Of Integer, Decimal)
+        For Each col In {cst_ColT2_StockCritN, cst_ColT2_StockCrit2, cst_ColT2_StockCritNext}
+            Dim idCrit As Integer = If(col = cst_ColT2_StockCritN, cfg.critN, If(col = cst_ColT2_StockCrit2, cfg.crit2, cfg.critNP1))
+            Dim stocks = From s In db.StockMags Join a In db.Articles On s.idArt Equals a.id _
+                         Join m In db.Models On a.idMod Equals m.id Join c In db.Mod_Crits On m.id Equals c.idMod _
+                         Join sc In db.SousCategories On m.idSCat Equals sc.id _
+                         Where s.idMag = idMag And c.idCrit = idCrit _
+                         Group By sc.idCat, m.idFourn Into qte = Sum(s.quantite), montant = Sum(s.quantite * s.prixAchatMoy)
+            For Each x In stocks
+                Dim row As Integer = rowOf(x.idCat, x.idFourn)
+                AddT2(sheet, row, col, x.montant, totalRow)
+                If col = cst_ColT2_StockCritN And row <> -1 Then
+                    quantites(row) = If(quantites.ContainsKey(row), quantites(row), 0) + x.qte
+                End If
+            Next
+        Next
+        ' Average purchase price: stock value over quantity; a line with no quantity gets none.
+        For Each kvp As KeyValuePair(Of Integer, Decimal) In quantites
+            If kvp.Value <> 0 Then sheet(kvp.Key, cst_ColT2_PAM_N).Value = CDbl(sheet(kvp.Key, cst_ColT2_StockCritN).Value) / kvp.Value
+        Next
+
+        ' Ordered and not yet delivered.
+        Dim commandes = From l In db.LigneComs Join co In db.Commandes On l.idCommande Equals co.id _
+                        Join a In db.Articles On l.idArt Equals a.id _
+                        Join m In db.Models On a.idMod Equals m.id Join c In db.Mod_Crits On m.id Equals c.idMod _
+                        Join sc In db.SousCategories On m.idSCat Equals sc.id _
+                        Where co.idMag = idMag And c.idCrit = cfg.crit3 And l.quantite > l.quantiteLivree _
+                        Group By sc.idCat, m.idFourn Into qte = Sum(l.quantite - l.quantiteLivree), montant = Sum((l.quantite - l.quantiteLivree) * l.prixAchat)
+        For Each x In commandes
+            AddT2(sheet, rowOf(x.idCat, x.idFourn), cst_ColT2_StockComMontantCrit3, x.montant, totalRow)
+            AddT2(sheet, rowOf(x.idCat, x.idFourn), cst_ColT2_StockComQteCrit3, x.qte, totalRow)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Adds value to the cell of the row (none when -1) and to the total row (none when -1).
+    ''' </summary>
+    Private Sub AddT2(ByVal sheet As XLSheet, ByVal row As Integer, ByVal col As Integer, ByVal value As Double, ByVal totalRow As Integer)
+        For Each r In {row, totalRow}
+            If r <> -1 Then sheet(r, col).Value = CDbl(sheet(r, col).Value) + value
+        Next
     End Sub
 #End Region
 

@@ -224,4 +224,91 @@ Partial Public Module GPS
             SyvozaMessage.Show("Une erreur s'est produite pendant le traitement des données:", ex.ToString, "GPS")
         End Try
     End Sub
+    ''' <summary>
+    ''' Sets the first day and the length of the period of the current season: 1 "Février à août",
+    ''' 2 "Août à février", 3 "Année complète".
+    ''' </summary>
+    Private Sub ComputeStartDate()
+        Select Case cfg.periodNumber
+            Case 1
+                startDate = New Date(If(Today.Month >= 2, Today.Year, Today.Year - 1), 2, 1)
+                numberOfMonth = 7
+            Case 2
+                startDate = New Date(If(Today.Month >= 8, Today.Year, Today.Year - 1), 8, 1)
+                numberOfMonth = 7
+            Case Else
+                startDate = New Date(Today.Year, 1, 1)
+                numberOfMonth = 12
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Shows the objectives of the store per category, then per supplier.
+    ''' </summary>
+    Private Sub GetObjectif(ByVal idMag As Integer)
+        Using dc As New dcGPSDataContext(Syvoza.slConnect.defs.gTxMgr.cx)
+            For Each type In {frmGPSObj.ExistingTypeObj.Categ, frmGPSObj.ExistingTypeObj.Fourn}
+                Using frm As New frmGPSObj
+                    frm.IdMag = idMag
+                    frm.FirstMonth = startDate
+                    frm.NumberOfMonth = numberOfMonth
+                    frm.TypeObj = type
+                    frm.CategList = CategLines
+                    frm.FournList = GetMainFourns(dc, idMag)
+                    frm.ShowDialog()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The store's main suppliers, largest sales of the models with criterion critN first, at most
+    ''' cfg.maxFourn, with their names.
+    ''' </summary>
+    Private Function GetMainFourns(ByVal dc As dcGPSDataContext, ByVal idMag As Integer) As Dictionary(Of Integer, String)
+        Dim fourns = (From v In dc.StatVentes Join m In dc.Models On v.idMod Equals m.id _
+                      Join c In dc.Mod_Crits On m.id Equals c.idMod _
+                      Join f In dc.FournMags On m.idFourn Equals f.id _
+                      Where v.idMag = idMag And c.idCrit = cfg.critN _
+                      Group By m.idFourn, f.raison_sociale Into PV = Sum(v.quantite * v.prixVente) _
+                      Order By PV Descending).Take(cfg.maxFourn)
+        Return fourns.ToDictionary(Function(f) f.idFourn, Function(f) f.raison_sociale)
+    End Function
+
+    ''' <summary>
+    ''' Copies GPS.xls to a file named after the store, loads it and writes the titles, the
+    ''' category labels and the main suppliers. Returns the path of the copy.
+    ''' </summary>
+    Private Function CreateBook(ByVal nomMag As String, ByVal idMag As Integer) As String
+        Dim nomFichier As String = String.Format("{0}\GPS_{1}_{2:yyyyMMdd_HHmmss}.xls", Application.StartupPath, nomMag, Now())
+        My.Computer.FileSystem.CopyFile(Application.StartupPath & "\GPS.xls", nomFichier)
+        currentMagBook.Load(nomFichier)
+        sheetCateg = currentMagBook.Sheets(0)
+        sheetFourn = currentMagBook.Sheets(1)
+
+        For Each sheet As XLSheet In {sheetCateg, sheetFourn}
+            sheet(cst_RowT1_Title, cst_ColTitleMag).Value = nomMag
+            sheet(cst_RowT1_Title, cst_ColTitlePeriode).Value = startDate.ToString("MMMM yyyy") & " - " & startDate.AddMonths(numberOfMonth - 1).ToString("MMMM yyyy")
+            sheet(cst_RowT1_Title, cst_ColTitleDate).Value = Today.ToShortDateString()
+            For m As Integer = 0 To numberOfMonth - 1
+                sheet(cst_RowT1_Month, cst_ColT1FirstMonth + m * cst_ColT1MonthWidth).Value = startDate.AddMonths(m).ToString("MMMM yyyy")
+            Next
+        Next
+
+        Dim noms As Dictionary(Of Integer, String) = db.Categories.ToDictionary(Function(c) c.id, Function(c) c.nom)
+        For Each kvp As KeyValuePair(Of Integer, Integer) In CategLines
+            If noms.ContainsKey(kvp.Key) Then
+                sheetCateg(kvp.Value, cst_ColFournLabels).Value = noms(kvp.Key)
+                sheetCateg(kvp.Value + cst_RowT2_CatFirstRowDiff, cst_ColFournLabels).Value = noms(kvp.Key)
+            End If
+        Next
+
+        FournLines.Clear()
+        For Each kvp As KeyValuePair(Of Integer, String) In GetMainFourns(db, idMag)
+            FournLines.Add(kvp.Key, cst_RowT1_FirstFournRow + FournLines.Count)
+            sheetFourn(FournLines(kvp.Key), cst_ColFournLabels).Value = kvp.Value
+        Next
+        Return nomFichier
+    End Function
+
 End Module

@@ -578,4 +578,909 @@ Partial Public Class Mod_Crit
 	End Sub
 End Class
 
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.FournMag")>  _
+Partial Public Class FournMag
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _raison_sociale As String
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_raison_sociale", DbType:="VarChar(50)")>  _
+	Public Property raison_sociale() As String
+		Get
+			Return Me._raison_sociale
+		End Get
+		Set
+			If (String.Equals(Me._raison_sociale, value) = false) Then
+				Me.SendPropertyChanging
+				Me._raison_sociale = value
+				Me.SendPropertyChanged("raison_sociale")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.SousCategorie")>  _
+Partial Public Class SousCategorie
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idCat As Integer
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idCat", DbType:="Int NOT NULL")>  _
+	Public Property idCat() As Integer
+		Get
+			Return Me._idCat
+		End Get
+		Set
+			If ((Me._idCat = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idCat = value
+				Me.SendPropertyChanged("idCat")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.StockMag")>  _
+Partial Public Class StockMag
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idMag As Integer
+	
+	Private _idArt As Integer
+	
+	Private _quantite As Integer
+	
+	Private _prixAchatMoy As Decimal
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMag", DbType:="Int NOT NULL")>  _
+	Public Property idMag() As Integer
+		Get
+			Return Me._idMag
+		End Get
+		Set
+			If ((Me._idMag = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMag = value
+				Me.SendPropertyChanged("idMag")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idArt", DbType:="Int NOT NULL")>  _
+	Public Property idArt() As Integer
+		Get
+			Return Me._idArt
+		End Get
+		Set
+			If ((Me._idArt = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idArt = value
+				Me.SendPropertyChanged("idArt")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_quantite", DbType:="Int NOT NULL")>  _
+	Public Property quantite() As Integer
+		Get
+			Return Me._quantite
+		End Get
+		Set
+			If ((Me._quantite = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._quantite = value
+				Me.SendPropertyChanged("quantite")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_prixAchatMoy", DbType:="Decimal(19,2) NOT NULL")>  _
+	Public Property prixAchatMoy() As Decimal
+		Get
+			Return Me._prixAchatMoy
+		End Get
+		Set
+			If ((Me._prixAchatMoy = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._prixAchatMoy = value
+				Me.SendPropertyChanged("prixAchatMoy")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Article")>  _
+Partial Public Class Article
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idMod As Integer
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMod", DbType:="Int NOT NULL")>  _
+	Public Property idMod() As Integer
+		Get
+			Return Me._idMod
+		End Get
+		Set
+			If ((Me._idMod = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMod = value
+				Me.SendPropertyChanged("idMod")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Commande")>  _
+Partial Public Class Commande
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idMag As Integer
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMag", DbType:="Int NOT NULL")>  _
+	Public Property idMag() As Integer
+		Get
+			Return Me._idMag
+		End Get
+		Set
+			If ((Me._idMag = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMag = value
+				Me.SendPropertyChanged("idMag")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.LigneCom")>  _
+Partial Public Class LigneCom
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idCommande As Integer
+	
+	Private _idArt As Integer
+	
+	Private _quantite As Integer
+	
+	Private _quantiteLivree As Integer
+	
+	Private _prixAchat As Decimal
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idCommande", DbType:="Int NOT NULL")>  _
+	Public Property idCommande() As Integer
+		Get
+			Return Me._idCommande
+		End Get
+		Set
+			If ((Me._idCommande = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idCommande = value
+				Me.SendPropertyChanged("idCommande")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idArt", DbType:="Int NOT NULL")>  _
+	Public Property idArt() As Integer
+		Get
+			Return Me._idArt
+		End Get
+		Set
+			If ((Me._idArt = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idArt = value
+				Me.SendPropertyChanged("idArt")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_quantite", DbType:="Int NOT NULL")>  _
+	Public Property quantite() As Integer
+		Get
+			Return Me._quantite
+		End Get
+		Set
+			If ((Me._quantite = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._quantite = value
+				Me.SendPropertyChanged("quantite")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_quantiteLivree", DbType:="Int NOT NULL")>  _
+	Public Property quantiteLivree() As Integer
+		Get
+			Return Me._quantiteLivree
+		End Get
+		Set
+			If ((Me._quantiteLivree = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._quantiteLivree = value
+				Me.SendPropertyChanged("quantiteLivree")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_prixAchat", DbType:="Decimal(19,2) NOT NULL")>  _
+	Public Property prixAchat() As Decimal
+		Get
+			Return Me._prixAchat
+		End Get
+		Set
+			If ((Me._prixAchat = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._prixAchat = value
+				Me.SendPropertyChanged("prixAchat")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Objectif")>  _
+Partial Public Class Objectif
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idMag As Integer
+	
+	Private _date As Date
+	
+	Private _montant As Decimal
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMag", DbType:="Int NOT NULL")>  _
+	Public Property idMag() As Integer
+		Get
+			Return Me._idMag
+		End Get
+		Set
+			If ((Me._idMag = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMag = value
+				Me.SendPropertyChanged("idMag")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Name:="date", Storage:="_date", DbType:="DateTime NOT NULL")>  _
+	Public Property [date]() As Date
+		Get
+			Return Me._date
+		End Get
+		Set
+			If ((Me._date = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._date = value
+				Me.SendPropertyChanged("[date]")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_montant", DbType:="Decimal(19,2) NOT NULL")>  _
+	Public Property montant() As Decimal
+		Get
+			Return Me._montant
+		End Get
+		Set
+			If ((Me._montant = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._montant = value
+				Me.SendPropertyChanged("montant")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Model")>  _
+Partial Public Class Model
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idSCat As Integer
+	
+	Private _idFourn As Integer
+	
+	Private _Mod_Crits As EntitySet(Of Mod_Crit)
+	
+	Public Sub New()
+		MyBase.New
+		Me._Mod_Crits = New EntitySet(Of Mod_Crit)(AddressOf Me.attach_Mod_Crits, AddressOf Me.detach_Mod_Crits)
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idSCat", DbType:="Int NOT NULL")>  _
+	Public Property idSCat() As Integer
+		Get
+			Return Me._idSCat
+		End Get
+		Set
+			If ((Me._idSCat = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idSCat = value
+				Me.SendPropertyChanged("idSCat")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idFourn", DbType:="Int NOT NULL")>  _
+	Public Property idFourn() As Integer
+		Get
+			Return Me._idFourn
+		End Get
+		Set
+			If ((Me._idFourn = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idFourn = value
+				Me.SendPropertyChanged("idFourn")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="Model_Mod_Crit", Storage:="_Mod_Crits", ThisKey:="id", OtherKey:="idMod")>  _
+	Public Property Mod_Crits() As EntitySet(Of Mod_Crit)
+		Get
+			Return Me._Mod_Crits
+		End Get
+		Set
+			Me._Mod_Crits.Assign(value)
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+	
+	Private Sub attach_Mod_Crits(ByVal entity As Mod_Crit)
+		Me.SendPropertyChanging
+		entity.Model = Me
+	End Sub
+	
+	Private Sub detach_Mod_Crits(ByVal entity As Mod_Crit)
+		Me.SendPropertyChanging
+		entity.Model = Nothing
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Categorie")>  _
+Partial Public Class Categorie
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _nom As String
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_nom", DbType:="VarChar(50)")>  _
+	Public Property nom() As String
+		Get
+			Return Me._nom
+		End Get
+		Set
+			If (String.Equals(Me._nom, value) = false) Then
+				Me.SendPropertyChanging
+				Me._nom = value
+				Me.SendPropertyChanged("nom")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.StatVente")>  _
+Partial Public Class StatVente
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _date As Date
+	
+	Private _idMag As Integer
+	
+	Private _idMod As Integer
+	
+	Private _quantite As Integer
+	
+	Private _prixVente As Decimal
+	
+	Private _prixAchat As Decimal
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Name:="date", Storage:="_date", DbType:="DateTime NOT NULL")>  _
+	Public Property [date]() As Date
+		Get
+			Return Me._date
+		End Get
+		Set
+			If ((Me._date = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._date = value
+				Me.SendPropertyChanged("[date]")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMag", DbType:="Int NOT NULL")>  _
+	Public Property idMag() As Integer
+		Get
+			Return Me._idMag
+		End Get
+		Set
+			If ((Me._idMag = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMag = value
+				Me.SendPropertyChanged("idMag")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMod", DbType:="Int NOT NULL")>  _
+	Public Property idMod() As Integer
+		Get
+			Return Me._idMod
+		End Get
+		Set
+			If ((Me._idMod = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMod = value
+				Me.SendPropertyChanged("idMod")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_quantite", DbType:="Int NOT NULL")>  _
+	Public Property quantite() As Integer
+		Get
+			Return Me._quantite
+		End Get
+		Set
+			If ((Me._quantite = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._quantite = value
+				Me.SendPropertyChanged("quantite")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_prixVente", DbType:="Decimal(19,2) NOT NULL")>  _
+	Public Property prixVente() As Decimal
+		Get
+			Return Me._prixVente
+		End Get
+		Set
+			If ((Me._prixVente = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._prixVente = value
+				Me.SendPropertyChanged("prixVente")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_prixAchat", DbType:="Decimal(19,2) NOT NULL")>  _
+	Public Property prixAchat() As Decimal
+		Get
+			Return Me._prixAchat
+		End Get
+		Set
+			If ((Me._prixAchat = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._prixAchat = value
+				Me.SendPropertyChanged("prixAchat")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
 End Namespace

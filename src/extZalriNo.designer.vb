@@ -3,6 +3,777 @@ Imports System.Data.Linq
 Imports System.Data.Linq.Mapping
 
 
+<Global.System.Data.Linq.Mapping.DatabaseAttribute(Name:="Detail")>  _
+Partial Public Class extZalriNoDataClassesDataContext
+	Inherits System.Data.Linq.DataContext
+	
+	Private Shared mappingSource As System.Data.Linq.Mapping.MappingSource = New AttributeMappingSource()
+	
+	Public Sub New(ByVal connection As System.Data.IDbConnection)
+		MyBase.New(connection, mappingSource)
+	End Sub
+	
+	Public ReadOnly Property StatVente() As System.Data.Linq.Table(Of StatVente)
+		Get
+			Return Me.GetTable(Of StatVente)
+		End Get
+	End Property
+	
+	Public ReadOnly Property Model() As System.Data.Linq.Table(Of Model)
+		Get
+			Return Me.GetTable(Of Model)
+		End Get
+	End Property
+	
+	Public ReadOnly Property SousCategorie() As System.Data.Linq.Table(Of SousCategorie)
+		Get
+			Return Me.GetTable(Of SousCategorie)
+		End Get
+	End Property
+	
+	Public ReadOnly Property FournMag() As System.Data.Linq.Table(Of FournMag)
+		Get
+			Return Me.GetTable(Of FournMag)
+		End Get
+	End Property
+	
+	Public ReadOnly Property StockMag() As System.Data.Linq.Table(Of StockMag)
+		Get
+			Return Me.GetTable(Of StockMag)
+		End Get
+	End Property
+	
+	Public ReadOnly Property Article() As System.Data.Linq.Table(Of Article)
+		Get
+			Return Me.GetTable(Of Article)
+		End Get
+	End Property
+	
+	Public ReadOnly Property StatMag() As System.Data.Linq.Table(Of StatMag)
+		Get
+			Return Me.GetTable(Of StatMag)
+		End Get
+	End Property
+	
+	Public ReadOnly Property StatVendeur() As System.Data.Linq.Table(Of StatVendeur)
+		Get
+			Return Me.GetTable(Of StatVendeur)
+		End Get
+	End Property
+	
+	Public ReadOnly Property Vendeurs() As System.Data.Linq.Table(Of Vendeur)
+		Get
+			Return Me.GetTable(Of Vendeur)
+		End Get
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.FunctionAttribute(Name:="dbo.BRARERA_RepartStockFourn")>  _
+	Public Function BRARERA_RepartStockFourn(<Global.System.Data.Linq.Mapping.ParameterAttribute(DbType:="Int")> ByVal uid As System.Nullable(Of Integer), <Global.System.Data.Linq.Mapping.ParameterAttribute(Name:="idMag", DbType:="Int")> ByVal idMag As System.Nullable(Of Integer)) As ISingleResult(Of BRARERA_RepartStockFournResult)
+		Dim result As IExecuteResult = Me.ExecuteMethodCall(Me, CType(System.Reflection.MethodInfo.GetCurrentMethod, System.Reflection.MethodInfo), uid, idMag)
+		Return CType(result.ReturnValue, ISingleResult(Of BRARERA_RepartStockFournResult))
+	End Function
+	
+	<Global.System.Data.Linq.Mapping.FunctionAttribute(Name:="dbo.BRARERA_RepartStockCat")>  _
+	Public Function BRARERA_RepartStockCat(<Global.System.Data.Linq.Mapping.ParameterAttribute(DbType:="Int")> ByVal uid As System.Nullable(Of Integer), <Global.System.Data.Linq.Mapping.ParameterAttribute(Name:="idMag", DbType:="Int")> ByVal idMag As System.Nullable(Of Integer)) As ISingleResult(Of BRARERA_RepartStockCatResult)
+		Dim result As IExecuteResult = Me.ExecuteMethodCall(Me, CType(System.Reflection.MethodInfo.GetCurrentMethod, System.Reflection.MethodInfo), uid, idMag)
+		Return CType(result.ReturnValue, ISingleResult(Of BRARERA_RepartStockCatResult))
+	End Function
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.FournMag")>  _
+Public Class FournMag
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _raison_sociale As String
+	
+	Private _StatVendeur As EntitySet(Of StatVendeur)
+	
+	Private _StatMag As EntitySet(Of StatMag)
+	
+	Public Sub New()
+		MyBase.New
+		Me._StatVendeur = New EntitySet(Of StatVendeur)(AddressOf Me.attach_StatVendeur, AddressOf Me.detach_StatVendeur)
+		Me._StatMag = New EntitySet(Of StatMag)(AddressOf Me.attach_StatMag, AddressOf Me.detach_StatMag)
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_raison_sociale", DbType:="VarChar(50)")>  _
+	Public Property raison_sociale() As String
+		Get
+			Return Me._raison_sociale
+		End Get
+		Set
+			If (String.Equals(Me._raison_sociale, value) = false) Then
+				Me.SendPropertyChanging
+				Me._raison_sociale = value
+				Me.SendPropertyChanged("raison_sociale")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="FournMag_StatVendeur", Storage:="_StatVendeur", ThisKey:="id", OtherKey:="idMag")>  _
+	Public Property StatVendeur() As EntitySet(Of StatVendeur)
+		Get
+			Return Me._StatVendeur
+		End Get
+		Set
+			Me._StatVendeur.Assign(value)
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="FournMag_StatMag", Storage:="_StatMag", ThisKey:="id", OtherKey:="idmag")>  _
+	Public Property StatMag() As EntitySet(Of StatMag)
+		Get
+			Return Me._StatMag
+		End Get
+		Set
+			Me._StatMag.Assign(value)
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+	
+	Private Sub attach_StatVendeur(ByVal entity As StatVendeur)
+		Me.SendPropertyChanging
+		entity.FournMag = Me
+	End Sub
+	
+	Private Sub detach_StatVendeur(ByVal entity As StatVendeur)
+		Me.SendPropertyChanging
+		entity.FournMag = Nothing
+	End Sub
+	
+	Private Sub attach_StatMag(ByVal entity As StatMag)
+		Me.SendPropertyChanging
+		entity.FournMag = Me
+	End Sub
+	
+	Private Sub detach_StatMag(ByVal entity As StatMag)
+		Me.SendPropertyChanging
+		entity.FournMag = Nothing
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Vendeur")>  _
+Public Class Vendeur
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _nom As String
+	
+	Private _prenom As String
+	
+	Private _StatVendeur As EntitySet(Of StatVendeur)
+	
+	Public Sub New()
+		MyBase.New
+		Me._StatVendeur = New EntitySet(Of StatVendeur)(AddressOf Me.attach_StatVendeur, AddressOf Me.detach_StatVendeur)
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_nom", DbType:="VarChar(50)")>  _
+	Public Property nom() As String
+		Get
+			Return Me._nom
+		End Get
+		Set
+			If (String.Equals(Me._nom, value) = false) Then
+				Me.SendPropertyChanging
+				Me._nom = value
+				Me.SendPropertyChanged("nom")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_prenom", DbType:="VarChar(50)")>  _
+	Public Property prenom() As String
+		Get
+			Return Me._prenom
+		End Get
+		Set
+			If (String.Equals(Me._prenom, value) = false) Then
+				Me.SendPropertyChanging
+				Me._prenom = value
+				Me.SendPropertyChanged("prenom")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="Vendeur_StatVendeur", Storage:="_StatVendeur", ThisKey:="id", OtherKey:="idVendeur")>  _
+	Public Property StatVendeur() As EntitySet(Of StatVendeur)
+		Get
+			Return Me._StatVendeur
+		End Get
+		Set
+			Me._StatVendeur.Assign(value)
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+	
+	Private Sub attach_StatVendeur(ByVal entity As StatVendeur)
+		Me.SendPropertyChanging
+		entity.Vendeur = Me
+	End Sub
+	
+	Private Sub detach_StatVendeur(ByVal entity As StatVendeur)
+		Me.SendPropertyChanging
+		entity.Vendeur = Nothing
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.StatVente")>  _
+Public Class StatVente
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _date As Date
+	
+	Private _idMag As Integer
+	
+	Private _idMod As Integer
+	
+	Private _idVendeur As Integer
+	
+	Private _quantite As Integer
+	
+	Private _prixVente As Decimal
+	
+	Private _prixAchat As Decimal
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Name:="date", Storage:="_date", DbType:="DateTime NOT NULL")>  _
+	Public Property [date]() As Date
+		Get
+			Return Me._date
+		End Get
+		Set
+			If ((Me._date = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._date = value
+				Me.SendPropertyChanged("[date]")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMag", DbType:="Int NOT NULL")>  _
+	Public Property idMag() As Integer
+		Get
+			Return Me._idMag
+		End Get
+		Set
+			If ((Me._idMag = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMag = value
+				Me.SendPropertyChanged("idMag")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMod", DbType:="Int NOT NULL")>  _
+	Public Property idMod() As Integer
+		Get
+			Return Me._idMod
+		End Get
+		Set
+			If ((Me._idMod = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMod = value
+				Me.SendPropertyChanged("idMod")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idVendeur", DbType:="Int NOT NULL")>  _
+	Public Property idVendeur() As Integer
+		Get
+			Return Me._idVendeur
+		End Get
+		Set
+			If ((Me._idVendeur = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idVendeur = value
+				Me.SendPropertyChanged("idVendeur")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_quantite", DbType:="Int NOT NULL")>  _
+	Public Property quantite() As Integer
+		Get
+			Return Me._quantite
+		End Get
+		Set
+			If ((Me._quantite = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._quantite = value
+				Me.SendPropertyChanged("quantite")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_prixVente", DbType:="Decimal(19,2) NOT NULL")>  _
+	Public Property prixVente() As Decimal
+		Get
+			Return Me._prixVente
+		End Get
+		Set
+			If ((Me._prixVente = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._prixVente = value
+				Me.SendPropertyChanged("prixVente")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_prixAchat", DbType:="Decimal(19,2) NOT NULL")>  _
+	Public Property prixAchat() As Decimal
+		Get
+			Return Me._prixAchat
+		End Get
+		Set
+			If ((Me._prixAchat = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._prixAchat = value
+				Me.SendPropertyChanged("prixAchat")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Model")>  _
+Public Class Model
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idSCat As Integer
+	
+	Private _idFourn As Integer
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idSCat", DbType:="Int NOT NULL")>  _
+	Public Property idSCat() As Integer
+		Get
+			Return Me._idSCat
+		End Get
+		Set
+			If ((Me._idSCat = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idSCat = value
+				Me.SendPropertyChanged("idSCat")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idFourn", DbType:="Int NOT NULL")>  _
+	Public Property idFourn() As Integer
+		Get
+			Return Me._idFourn
+		End Get
+		Set
+			If ((Me._idFourn = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idFourn = value
+				Me.SendPropertyChanged("idFourn")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.SousCategorie")>  _
+Public Class SousCategorie
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idCat As Integer
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idCat", DbType:="Int NOT NULL")>  _
+	Public Property idCat() As Integer
+		Get
+			Return Me._idCat
+		End Get
+		Set
+			If ((Me._idCat = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idCat = value
+				Me.SendPropertyChanged("idCat")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.StockMag")>  _
+Public Class StockMag
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idMag As Integer
+	
+	Private _idArt As Integer
+	
+	Private _quantite As Integer
+	
+	Private _prixAchatMoy As Decimal
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMag", DbType:="Int NOT NULL")>  _
+	Public Property idMag() As Integer
+		Get
+			Return Me._idMag
+		End Get
+		Set
+			If ((Me._idMag = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMag = value
+				Me.SendPropertyChanged("idMag")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idArt", DbType:="Int NOT NULL")>  _
+	Public Property idArt() As Integer
+		Get
+			Return Me._idArt
+		End Get
+		Set
+			If ((Me._idArt = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idArt = value
+				Me.SendPropertyChanged("idArt")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_quantite", DbType:="Int NOT NULL")>  _
+	Public Property quantite() As Integer
+		Get
+			Return Me._quantite
+		End Get
+		Set
+			If ((Me._quantite = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._quantite = value
+				Me.SendPropertyChanged("quantite")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_prixAchatMoy", DbType:="Decimal(19,2) NOT NULL")>  _
+	Public Property prixAchatMoy() As Decimal
+		Get
+			Return Me._prixAchatMoy
+		End Get
+		Set
+			If ((Me._prixAchatMoy = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._prixAchatMoy = value
+				Me.SendPropertyChanged("prixAchatMoy")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Article")>  _
+Public Class Article
+	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+	
+	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
+	
+	Private _id As Integer
+	
+	Private _idMod As Integer
+	
+	Public Sub New()
+		MyBase.New
+	End Sub
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
+	Public Property id() As Integer
+		Get
+			Return Me._id
+		End Get
+		Set
+			If ((Me._id = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._id = value
+				Me.SendPropertyChanged("id")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_idMod", DbType:="Int NOT NULL")>  _
+	Public Property idMod() As Integer
+		Get
+			Return Me._idMod
+		End Get
+		Set
+			If ((Me._idMod = value)  _
+						= false) Then
+				Me.SendPropertyChanging
+				Me._idMod = value
+				Me.SendPropertyChanged("idMod")
+			End If
+		End Set
+	End Property
+	
+	Public Event PropertyChanging As PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+	
+	Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+	
+	Protected Overridable Sub SendPropertyChanging()
+		If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanging(Me, emptyChangingEventArgs)
+		End If
+	End Sub
+	
+	Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+		If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+					= true) Then
+			RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+		End If
+	End Sub
+End Class
+
 <Table(Name:="dbo.StatVendeur")>  _
 Public Class StatVendeur
 	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged

@@ -154,6 +154,39 @@ Public Class frmGPSObj
     End Sub
 
 
+    Private Sub SaveCategMonth(ByVal numMois As Integer)
+        SaveMonth("BRARERA_GPSCateg", "idCat", numMois)
+    End Sub
+
+    Private Sub SaveFournMonth(ByVal numMois As Integer)
+        SaveMonth("BRARERA_GPSFourn", "idFourn", numMois)
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the store's objectives of the month by each line's objective (back from percent)
+    ''' and margin.
+    ''' </summary>
+    Private Sub SaveMonth(ByVal table As String, ByVal idColumn As String, ByVal numMois As Integer)
+        Dim strMois As String = Me.FirstMonth.AddMonths(numMois - 1).ToString("MMyyyy")
+        Using cmd As New SqlClient.SqlCommand("DELETE FROM " & table & " WHERE idMag = @idMag AND mois = @mois", Syvoza.slConnect.defs.gTxMgr.cx)
+            cmd.Parameters.AddWithValue("@idMag", Me.IdMag)
+            cmd.Parameters.AddWithValue("@mois", strMois)
+            cmd.ExecuteNonQuery()
+        End Using
+        For Each kvp As KeyValuePair(Of Integer, Integer) In gridLines
+            Dim obj As Object = fgObj(kvp.Value, numMois * 2)
+            Dim marge As Object = fgObj(kvp.Value, numMois * 2 + 1)
+            Using cmd As New SqlClient.SqlCommand("INSERT INTO " & table & " (idMag, mois, " & idColumn & ", obj, marge) VALUES (@idMag, @mois, @id, @obj, @marge)", Syvoza.slConnect.defs.gTxMgr.cx)
+                cmd.Parameters.AddWithValue("@idMag", Me.IdMag)
+                cmd.Parameters.AddWithValue("@mois", strMois)
+                cmd.Parameters.AddWithValue("@id", kvp.Key)
+                cmd.Parameters.AddWithValue("@obj", If(IsNumeric(obj), CDec(obj) * 100, DBNull.Value))
+                cmd.Parameters.AddWithValue("@marge", If(IsNumeric(marge), CDec(marge), DBNull.Value))
+                cmd.ExecuteNonQuery()
+            End Using
+        Next
+    End Sub
+
     Private Sub btOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btOK.Click
         For m As Integer = 1 To Me.NumberOfMonth
             If Me.TypeObj = ExistingTypeObj.Categ Then
