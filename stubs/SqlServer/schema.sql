@@ -1,0 +1,57 @@
+-- Stand-in for the shop database's host tables (Microsoft SQL Server, T-SQL): the tables and columns that
+-- the module, its host and the framework read or write. Loaded through the SQL Server stand-in by
+-- stubs/start-db.sh (a table that already exists is kept).
+CREATE TABLE dbo.FournMag (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, raison_sociale VARCHAR(50) NULL)
+GO
+CREATE TABLE dbo.Vendeur (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, nom VARCHAR(50) NULL, prenom VARCHAR(50) NULL, idMag INT NOT NULL)
+GO
+CREATE TABLE dbo.Categorie (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, nom VARCHAR(50) NULL)
+GO
+CREATE TABLE dbo.SousCategorie (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, nom VARCHAR(50) NULL, idCat INT NOT NULL)
+GO
+CREATE TABLE dbo.Model (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, nom VARCHAR(50) NULL, idSCat INT NOT NULL, idFourn INT NOT NULL,
+    prixAchat DECIMAL(19,2) NULL, prixVente DECIMAL(19,2) NULL,
+    couleur VARCHAR(30) NULL, taille VARCHAR(30) NULL, longueur VARCHAR(30) NULL)
+GO
+CREATE TABLE dbo.Article (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idMod INT NOT NULL)
+GO
+CREATE TABLE dbo.StockMag (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idMag INT NOT NULL, idArt INT NOT NULL, quantite INT NOT NULL,
+    prixAchatMoy DECIMAL(19,4) NOT NULL)
+GO
+CREATE TABLE dbo.StatVente (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, [date] DATETIME NOT NULL, idMag INT NOT NULL, idMod INT NOT NULL,
+    idVendeur INT NULL, quantite INT NOT NULL, prixVente DECIMAL(19,2) NOT NULL, prixAchat DECIMAL(19,2) NOT NULL)
+GO
+CREATE TABLE dbo.StatMag (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idmag INT NOT NULL, [date] DATETIME NOT NULL,
+    totVente DECIMAL(19,2) NOT NULL DEFAULT 0, totAchat DECIMAL(19,2) NOT NULL DEFAULT 0, totRemise DECIMAL(19,2) NOT NULL DEFAULT 0,
+    especes DECIMAL(19,2) NOT NULL DEFAULT 0, cheque DECIMAL(19,2) NOT NULL DEFAULT 0, carte DECIMAL(19,2) NOT NULL DEFAULT 0,
+    depense DECIMAL(19,2) NOT NULL DEFAULT 0, nbrVente INT NOT NULL DEFAULT 0, nbrArticle DECIMAL(9,2) NOT NULL DEFAULT 0,
+    reelTotVente DECIMAL(19,2) NOT NULL DEFAULT 0, reelNbrVente INT NOT NULL DEFAULT 0, reelNbrArticle DECIMAL(9,2) NOT NULL DEFAULT 0,
+    totVenteHT DECIMAL(19,2) NOT NULL DEFAULT 0, nbrPassage INT NOT NULL DEFAULT 0, commentaire VARCHAR(250) NULL,
+    montantTVA1 DECIMAL(19,2) NOT NULL DEFAULT 0, montantTVA2 DECIMAL(19,2) NOT NULL DEFAULT 0, montantTVA3 DECIMAL(19,2) NOT NULL DEFAULT 0,
+    montantTVA4 DECIMAL(19,2) NOT NULL DEFAULT 0, montantTVA5 DECIMAL(19,2) NOT NULL DEFAULT 0)
+GO
+CREATE TABLE dbo.StatVendeur (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idMag INT NOT NULL, [date] DATETIME NOT NULL, idVendeur INT NOT NULL,
+    totVente DECIMAL(19,2) NOT NULL DEFAULT 0, remise DECIMAL(19,2) NOT NULL DEFAULT 0, nbrVente INT NOT NULL DEFAULT 0,
+    nbrArticle DECIMAL(9,2) NOT NULL DEFAULT 0, reelTotVente DECIMAL(19,2) NOT NULL DEFAULT 0, reelNbrVente INT NOT NULL DEFAULT 0,
+    reelNbrArticle DECIMAL(9,2) NOT NULL DEFAULT 0)
+GO
+CREATE TABLE dbo.Critere (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, nom VARCHAR(30) NOT NULL)
+GO
+CREATE TABLE dbo.Mod_Crit (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idMod INT NOT NULL, idCrit INT NOT NULL)
+GO
+CREATE TABLE dbo.Objectif (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idMag INT NOT NULL, [date] DATETIME NOT NULL, montant DECIMAL(19,2) NOT NULL)
+GO
+CREATE TABLE dbo.Commande (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idMag INT NOT NULL, dateCom DATETIME NULL)
+GO
+CREATE TABLE dbo.LigneCom (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idCommande INT NOT NULL, idArt INT NOT NULL, quantite INT NOT NULL,
+    quantiteLivree INT NOT NULL DEFAULT 0, prixAchat DECIMAL(19,4) NOT NULL)
+GO
+-- stores chosen by a user (the store selector writes them)
+CREATE TABLE dbo.filterMag (uid INT NOT NULL, id INT NOT NULL)
+GO
+-- stock criteria chosen by a user (frmMultiCritList)
+CREATE TABLE dbo.filterCrit (uid INT NOT NULL, idCrit INT NOT NULL)
+GO
+-- missed sales (articles asked for at the till and not in stock)
+CREATE TABLE dbo.VenteManquee (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, idArt BIGINT NOT NULL, idmag INT NOT NULL, [date] DATETIME NOT NULL)
+GO
