@@ -14,21 +14,31 @@ Public Module Ui
     Private lastAnswer As Date
     Private stuck As Boolean
 
-    ''' <summary>Runs job on the UI thread (the host's station set once); every queued answer must be used.</summary>
+    ''' <summary>Starts the UI thread once, with the station set up as the host does.</summary>
+    Public Sub Start()
+        If uiThread IsNot Nothing Then Return
+        Dim ready As New ManualResetEventSlim
+        uiThread = New Thread(Sub()
+                                  Host.HostMain.Init({})
+                                  ' A test run of its own may point at another database stand-in.
+                                  Dim port As String = Environment.GetEnvironmentVariable("SQLSERVER_PORT")
+                                  If port IsNot Nothing Then gTxMgr.ConnectionString = gTxMgr.ConnectionString.Replace(",14330", "," & port)
+                                  Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
+                                  AddHandler t.Tick, AddressOf Tick
+                                  t.Start()
+                                  ready.Set()
+                                  Do
+                                      work.Take()()
+                                  Loop
+                              End Sub) With {.IsBackground = True}
+        uiThread.SetApartmentState(ApartmentState.STA)
+        uiThread.Start()
+        ready.Wait()
+    End Sub
+
+    ''' <summary>Runs job on the UI thread; every queued answer must be used.</summary>
     Public Sub Run(job As Action)
-        If uiThread Is Nothing Then
-            uiThread = New Thread(Sub()
-                                      HostMain.Init({})
-                                      Dim t As New Timer With {.Interval = 50}
-                                      AddHandler t.Tick, AddressOf Tick
-                                      t.Start()
-                                      Do
-                                          work.Take()()
-                                      Loop
-                                  End Sub) With {.IsBackground = True}
-            uiThread.SetApartmentState(ApartmentState.STA)
-            uiThread.Start()
-        End If
+        Start()
         Dim err As Exception = Nothing
         Dim done As New ManualResetEventSlim
         lastAnswer = Now : stuck = False
@@ -64,7 +74,7 @@ Public Module Ui
             For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
                 If f.Visible AndAlso f.Name = answers.Peek().Key Then
                     lastAnswer = Now
-                    answers.Dequeue().Value(f)
+                    answers.Dequeue().Value.Invoke(f)
                     Return
                 End If
             Next
@@ -96,6 +106,7 @@ End Module
 Public Module Db
     ''' <summary>Runs a statement with its values as parameters @p0, @p1, ...</summary>
     Public Function Exec(sql As String, ParamArray values As Object()) As Integer
+        Ui.Start()
         Using cmd As New SqlCommand(sql, gTxMgr.cx)
             For i As Integer = 0 To values.Length - 1
                 cmd.Parameters.AddWithValue("@p" & i, values(i))
@@ -105,6 +116,7 @@ Public Module Db
     End Function
 
     Public Function Scalar(sql As String, ParamArray values As Object()) As Object
+        Ui.Start()
         Using cmd As New SqlCommand(sql, gTxMgr.cx)
             For i As Integer = 0 To values.Length - 1
                 cmd.Parameters.AddWithValue("@p" & i, values(i))

@@ -11,6 +11,22 @@ Imports Syvoza.slConnect.defs
 Public Module HostMain
 
     Public Sub Main(args As String())
+        Dim status As String = Init(args)
+        Using reader As New CardReader()
+            reader.Start()
+            Application.EnableVisualStyles()
+            ' An error in a module window (e.g. in its Load) is reported, and the host keeps running.
+            AddHandler Application.ThreadException, Sub(o, e)
+                                                        Console.Error.WriteLine(e.Exception.ToString())
+                                                        MessageBox.Show(e.Exception.Message, "Erreur")
+                                                    End Sub
+            Application.Run(New HostForm(ModuleLoader.LoadEntries(), status))
+        End Using
+    End Sub
+
+    ''' <summary>Sets the culture, the station, the user, the module folders and the database
+    ''' connection as the host does at start; returns the database state.</summary>
+    Public Function Init(args As String()) As String
         Dim fr As New CultureInfo("fr-FR")
         Thread.CurrentThread.CurrentCulture = fr
         Thread.CurrentThread.CurrentUICulture = fr
@@ -43,25 +59,13 @@ Public Module HostMain
         ModuleLoader.ModuleFolder = hostFolder
         ModuleLoader.SourceFolder = Path.GetFullPath(Path.Combine(hostFolder, src))
 
-        Dim status As String
         Try
             gTxMgr.ConnectionString = cs
-            status = "Base: " & gTxMgr.cx.State.ToString()
+            Return "Base: " & gTxMgr.cx.State.ToString()
         Catch ex As Exception
-            status = "Base: " & ex.Message
             Console.Error.WriteLine("Database: " & ex.Message)
+            Return "Base: " & ex.Message
         End Try
-
-        Using reader As New CardReader()
-            reader.Start()
-            Application.EnableVisualStyles()
-            ' An error in a module window (e.g. in its Load) is reported, and the host keeps running.
-            AddHandler Application.ThreadException, Sub(o, e)
-                                                        Console.Error.WriteLine(e.Exception.ToString())
-                                                        MessageBox.Show(e.Exception.Message, "Erreur")
-                                                    End Sub
-            Application.Run(New HostForm(ModuleLoader.LoadEntries(), status))
-        End Using
-    End Sub
+    End Function
 
 End Module

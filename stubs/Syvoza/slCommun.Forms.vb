@@ -52,7 +52,6 @@ Namespace Syvoza.slCommun
         None = 0
         Read = 1
         Write = 2
-        Admin = 3
     End Enum
 
     Public Class cGlobalOptions

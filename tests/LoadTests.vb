@@ -1,0 +1,35 @@
+Imports Host
+
+' Job 1 (load into the host) and job 10 (module update), through the host stand-in's loader.
+Public Class LoadTests
+    <Fact>
+    Public Sub BothMenusRegisterTheirEntries()
+        Ui.Run(Sub()
+                   Dim entries = ModuleLoader.LoadEntries()
+                   Assert.Equal(13, entries.Count)
+                   Assert.Equal(2, entries.Where(Function(e) e.Dest.IsSeparator).Count())
+                   Assert.Equal({"SaisieCadeau", "ConsultCadeau", "UpdateExtModule", "MissedSales"},
+                                entries.Where(Function(e) e.Owner.Name = "frmCaisse2").Select(Function(e) e.Dest.Action))
+                   Assert.True(entries.Where(Function(e) Not e.Dest.IsSeparator).All(Function(e) e.Dest.Image IsNot Nothing))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnEntryRunsTheSharedSubOfItsName()
+        Ui.Answer("frmConsultCadeau", Sub(f) f.Close())
+        Ui.Run(Sub() ModuleLoader.Invoke("ConsultCadeau", "frmCaisse2"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCopiesTheAssociatedFiles()
+        Ui.Run(Sub()
+                   For Each name In {"ModeleCateg.xls", "ModeleFourn.xls", "GPS.xls"}
+                       IO.File.Delete(IO.Path.Combine(ModuleLoader.ModuleFolder, name))
+                   Next
+                   ModuleLoader.Invoke("UpdateExtModule", "frmDetail")
+                   For Each name In {"ModeleCateg.xls", "ModeleFourn.xls", "GPS.xls"}
+                       Assert.True(IO.File.Exists(IO.Path.Combine(ModuleLoader.ModuleFolder, name)), name)
+                   Next
+               End Sub)
+    End Sub
+End Class
