@@ -9,6 +9,7 @@ here=$(cd "$(dirname "$0")" && pwd)
 root=$(dirname "$here")
 run=${SQLSERVER_RUN:-/tmp/sqlserver-standin}
 port=${SQLSERVER_PORT:-14330}
+db=${SQLSERVER_DB:-detail}
 mkdir -p "$run"
 
 # PostgreSQL: the cluster that the package made (made here if missing), started if down.
@@ -19,8 +20,8 @@ pgport=$(pg_lsclusters -h | awk -v v="$ver" '$1 == v && $2 == "main" {print $3}'
 for _ in $(seq 60); do pg_isready -q -h 127.0.0.1 -p "$pgport" && break; sleep 0.5; done
 pg() ( cd / && runuser -u postgres -- psql -X -q -p "$pgport" -v ON_ERROR_STOP=1 -tA "$@" )
 [ "$(pg -c "SELECT 1 FROM pg_roles WHERE rolname = 'sa'")" = 1 ] || pg -c "CREATE ROLE sa LOGIN PASSWORD 'sa'"
-[ "$(pg -c "SELECT 1 FROM pg_database WHERE datname = 'detail'")" = 1 ] || pg -c "CREATE DATABASE detail OWNER sa"
-export SQLSERVER_PG="Host=127.0.0.1;Port=$pgport;Database=detail;Username=sa;Password=sa"
+[ "$(pg -c "SELECT 1 FROM pg_database WHERE datname = '$db'")" = 1 ] || pg -c "CREATE DATABASE $db OWNER sa"
+export SQLSERVER_PG="Host=127.0.0.1;Port=$pgport;Database=$db;Username=sa;Password=sa"
 
 # The stand-in: built when missing or older than its sources (a running older one is stopped).
 proj=$here/SqlServer
