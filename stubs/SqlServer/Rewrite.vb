@@ -1,4 +1,4 @@
-' Stand-in for Microsoft SQL Server: turns the Tk-SQL that the module, its host and LINQ to SQL send
+' Stand-in for Microsoft SQL Server: turns the T-SQL that the module, its host and LINQ to SQL send
 ' into PostgreSQL: [names], dbo., TOP (n), CONVERT, CAST types, DATEPART, ISNULL, SCOPE_IDENTITY,
 ' GETDATE, CREATE TABLE types and IDENTITY. String "+" and int results of COUNT/SUM are done by the
 ' operator and aggregates that Program.Setup creates; "@name" parameters are left to Npgsql.
