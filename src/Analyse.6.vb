@@ -83,12 +83,12 @@ Partial Public Module Analyse
                         Try
                             If pos = cst_Cat_RowAutreCateg Then
                                 ' Categories mapped to the shared other row add raw revenue here;
-                                ' every other category row gets its share directly.
+                                ' the other rows add their share (categories 21 and 22 share row 14).
                                 mySht(cst_Cat_RowAutreCateg, myExcelCA).Value = CDbl(mySht(cst_Cat_RowAutreCateg, myExcelCA).Value) + Convert.ToDouble(sv.PV)
                             ElseIf vend.ca = 0 Then
                                 mySht(pos, myExcelCA).Value = 0
                             Else
-                                mySht(pos, myExcelCA).Value = sv.PV / vend.ca
+                                mySht(pos, myExcelCA).Value = CDbl(mySht(pos, myExcelCA).Value) + sv.PV / vend.ca
                             End If
                             totCA += Convert.ToDouble(sv.PV)
                             totMarge += Convert.ToDouble(sv.PA)

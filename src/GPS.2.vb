@@ -22,25 +22,25 @@ Partial Public Module GPS
 
     Private Sub T1Categ(ByVal idMag As Integer)
         Dim categ = (From v In db.StatVentes Where v.idMag = idMag _
-         And v.date >= startDate.AddYears(-1) And v.date <= startDate.AddYears(-1).AddMonths(numberOfMonth) _
+         And v.date >= startDate.AddYears(-1) And v.date < startDate.AddYears(-1).AddMonths(numberOfMonth) _
          Group By Month = v.date.Month _
         Into PV = Sum(v.quantite * v.prixVente)).ToDictionary(Function(x) x.Month, Function(y) y.PV)
 
         Dim categCaW As Dictionary(Of Integer, Decimal)
         categCaW = (From v In db.StatVentes Where v.idMag = idMag _
-         And v.date >= startDate And v.date <= startDate.AddMonths(numberOfMonth) _
+         And v.date >= startDate And v.date < startDate.AddMonths(numberOfMonth) _
          Group By Month = v.date.Month _
         Into PV = Sum(v.quantite * v.prixVente)).ToDictionary(Function(x) x.Month, Function(y) y.PV)
 
         Dim stats = (From v In db.StatVentes Join m In db.Models On v.idMod Equals m.id _
                      Join c In db.SousCategories On m.idSCat Equals c.id _
-                     Where v.idMag = idMag And v.date >= startDate.AddYears(-1) And v.date <= startDate.AddYears(-1).AddMonths(numberOfMonth) _
+                     Where v.idMag = idMag And v.date >= startDate.AddYears(-1) And v.date < startDate.AddYears(-1).AddMonths(numberOfMonth) _
                      Group By Month = v.date.Month, c.idCat _
                      Into PV = Sum(v.quantite * v.prixVente), PA = Sum(v.quantite * v.prixAchat))
 
         Dim statsW = (From v In db.StatVentes Join m In db.Models On v.idMod Equals m.id _
                      Join c In db.SousCategories On m.idSCat Equals c.id _
-                     Where v.idMag = idMag And v.date >= startDate And v.date <= startDate.AddMonths(numberOfMonth) _
+                     Where v.idMag = idMag And v.date >= startDate And v.date < startDate.AddMonths(numberOfMonth) _
                      Group By Month = v.date.Month, c.idCat _
                      Into PV = Sum(v.quantite * v.prixVente), PA = Sum(v.quantite * v.prixAchat))
 

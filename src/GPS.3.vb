@@ -7,13 +7,13 @@ Partial Public Module GPS
         Dim monthRes = From v In db.StatVentes _
                         Join m In db.Models On v.idMod Equals m.id _
                         Join c In db.Mod_Crits On m.id Equals c.idMod _
-                        Where v.idMag = idMag And v.date >= startDate.AddYears(-1) And v.date <= startDate.AddYears(-1).AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
+                        Where v.idMag = idMag And v.date >= startDate.AddYears(-1) And v.date < startDate.AddYears(-1).AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
                         Group By Month = v.date.Month Into PV = Sum(v.quantite * v.prixVente)
 
         Dim montantLyRes = From v In db.StatVentes _
                            Join m In db.Models On v.idMod Equals m.id _
                            Join c In db.Mod_Crits On m.id Equals c.idMod _
-                           Where v.idMag = idMag And v.date >= startDate And v.date <= startDate.AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
+                           Where v.idMag = idMag And v.date >= startDate And v.date < startDate.AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
                            Group By Month = v.date.Month Into PV = Sum(v.quantite * v.prixVente)
 
         Dim resDic As Dictionary(Of Integer, Decimal) = monthRes.ToDictionary(Function(x) x.Month, Function(y) y.PV)
@@ -21,13 +21,13 @@ Partial Public Module GPS
         Dim fournLyRes = From v In db.StatVentes _
                           Join m In db.Models On v.idMod Equals m.id _
                           Join c In db.Mod_Crits On m.id Equals c.idMod _
-                          Where v.idMag = idMag And v.date >= startDate.AddYears(-1) And v.date <= startDate.AddYears(-1).AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
+                          Where v.idMag = idMag And v.date >= startDate.AddYears(-1) And v.date < startDate.AddYears(-1).AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
                           Group By Month = v.date.Month, m.idFourn Into volume = Sum(v.quantite), PV = Sum(v.quantite * v.prixVente), PA = Sum(v.quantite * v.prixAchat)
 
         Dim fournRes = From v In db.StatVentes _
                         Join m In db.Models On v.idMod Equals m.id _
                         Join c In db.Mod_Crits On m.id Equals c.idMod _
-                        Where v.idMag = idMag And v.date >= startDate And v.date <= startDate.AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
+                        Where v.idMag = idMag And v.date >= startDate And v.date < startDate.AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
                         Group By Month = v.date.Month, m.idFourn Into volume = Sum(v.quantite), PV = Sum(v.quantite * v.prixVente), PA = Sum(v.quantite * v.prixAchat)
 
         For Month As Integer = 0 To numberOfMonth - 1

@@ -19,10 +19,7 @@ Public Module Ui
         If uiThread IsNot Nothing Then Return
         Dim ready As New ManualResetEventSlim
         uiThread = New Thread(Sub()
-                                  Host.HostMain.Init({})
-                                  ' A test run of its own may point at another database stand-in.
-                                  Dim port As String = Environment.GetEnvironmentVariable("SQLSERVER_PORT")
-                                  If port IsNot Nothing Then gTxMgr.ConnectionString = gTxMgr.ConnectionString.Replace(",14330", "," & port)
+                                  Reset()
                                   Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
                                   AddHandler t.Tick, AddressOf Tick
                                   t.Start()
@@ -34,6 +31,15 @@ Public Module Ui
         uiThread.SetApartmentState(ApartmentState.STA)
         uiThread.Start()
         ready.Wait()
+    End Sub
+
+    ''' <summary>The station as the host sets it at start, with no store lock left by a till form.</summary>
+    Private Sub Reset()
+        Host.HostMain.Init({})
+        ' A test run of its own may point at another database stand-in.
+        Dim port As String = Environment.GetEnvironmentVariable("SQLSERVER_PORT")
+        If port IsNot Nothing Then gTxMgr.ConnectionString = gTxMgr.ConnectionString.Replace(",14330", "," & port)
+        Syvoza.slCommun.defs.gMagSelector.MonoSelection = -1
     End Sub
 
     ''' <summary>Runs job on the UI thread; every queued answer must be used.</summary>
@@ -48,6 +54,7 @@ Public Module Ui
                      Catch ex As Exception
                          err = ex
                      Finally
+                         Reset()
                          done.Set()
                      End Try
                  End Sub)
@@ -74,7 +81,9 @@ Public Module Ui
             For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
                 If f.Visible AndAlso f.Name = answers.Peek().Key Then
                     lastAnswer = Now
-                    answers.Dequeue().Value.Invoke(f)
+                    ' Acts once this tick is over, so that a dialog it opens gets its answer too.
+                    Dim act As Action(Of Form) = answers.Dequeue().Value
+                    f.BeginInvoke(New Action(Sub() act(f)))
                     Return
                 End If
             Next

@@ -13,9 +13,10 @@ if [ -z "${DISPLAY:-}" ]; then
   sleep 1
 fi
 export MONO_IOMAP=all
-runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+# The runner sits beside the module, as the host does, so that Application.StartupPath is the module's folder.
+cp "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/* "$out"/
 log=$(mktemp)
-(cd "$out" && mono "$runner" Tests.dll -noshadow -parallel none "$@") 2>&1 | tee "$log"
+(cd "$out" && mono xunit.console.exe Tests.dll -noshadow -parallel none "$@") 2>&1 | tee "$log"
 summary=$(grep -Eo 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -1)
 read -r total errors failed skipped < <(echo "$summary" | grep -Eo '[0-9]+' | tr '\n' ' ')
 total=${total:-0}; errors=${errors:-1}; failed=${failed:-0}; skipped=${skipped:-0}

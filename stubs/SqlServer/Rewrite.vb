@@ -1,6 +1,6 @@
 ' Stand-in for Microsoft SQL Server: turns the T-SQL that the module, its host and LINQ to SQL send
 ' into PostgreSQL: [names], dbo., TOP (n), CONVERT, CAST types, DATEPART, ISNULL, SCOPE_IDENTITY,
-' GETDATE, CREATE TABLE types and IDENTITY. String "+" and int results of COUNT/SUM are done by the
+' GETDATE, LIKE (case-insensitive), CREATE TABLE types and IDENTITY. String "+" and int results of COUNT/SUM are done by the
 ' operator and aggregates that Program.Setup creates; "@name" parameters are left to Npgsql.
 
 Public Class Tok
@@ -202,6 +202,9 @@ Public Class Rewriter
                 If f IsNot Nothing Then
                     sb.Append(f) : i = e + 1 : Continue While
                 End If
+            End If
+            If t.Iz("LIKE") Then
+                sb.Append("ILIKE") : i += 1 : Continue While   ' the CI collation (Session.Collation)
             End If
             If t.Iz("TOP") AndAlso nx < b Then
                 Dim before = sb.ToString.TrimEnd

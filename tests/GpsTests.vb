@@ -1,0 +1,264 @@
+Imports System.IO
+Imports System.Xml.Linq
+Imports C1.C1Excel
+Imports C1.Win.C1FlexGrid
+Imports Host
+
+' Jobs 7-9 (GPS parameters, objectives, workbook) from frmDetail's entries, on a day of Aug-Dec 2026: "Février à
+' août" is Feb-Aug 2026, "Août à février" Aug 2026-Feb 2027. Stores 1-2, suppliers A-C (11-13); criteria 1 N, 2 N-1,
+' 3 on order, 4 N+1; categories 2 (sheet row 10) and 12 (row 12); an article's id is its model's id.
+Public Class GpsTests
+    Private Shared ReadOnly Folder As String = Application.StartupPath
+    Private Shared ReadOnly ConfigFile As String = Path.Combine(Folder, "ExtZalrino.configGSP.xml")
+
+    Public Sub New()
+        Ui.Start()
+        ' The module works in Application.StartupPath, the runner's folder under xunit.console.
+        If Folder <> ModuleLoader.ModuleFolder.TrimEnd("/"c) Then File.Copy(Path.Combine(ModuleLoader.ModuleFolder, "GPS.xls"), Path.Combine(Folder, "GPS.xls"), True)
+        For Each f In Directory.GetFiles(Folder, "GPS_*.xls") : File.Delete(f) : Next
+        Db.Clear("FournMag", "Categorie", "SousCategorie", "Model", "Article", "StockMag", "StatVente", "Critere", "Mod_Crit",
+                 "Objectif", "Commande", "LigneCom", "BRARERA_GPSCateg", "BRARERA_GPSFourn", "filterMag")
+        Db.Insert("FournMag", "id, raison_sociale", {1, "Magasin 1"}, {2, "Magasin 2"}, {11, "Fourn A"}, {12, "Fourn B"}, {13, "Fourn C"})
+        For Each id In {2, 31, 12, 30, 22, 21, 24, 49, 5, 27, 50, 6, 29, 4, 32, 7, 28, 3, 26, 10, 33, 17, 18, 11, 43}
+            Db.Insert("Categorie", "id, nom", {id, If(id = 2, "Robes", If(id = 12, "Pulls", "Cat " & id))})
+        Next
+        Db.Insert("SousCategorie", "id, nom, idCat", {20, "Robes", 2}, {120, "Pulls", 12})
+        Db.Insert("Critere", "id, nom", {1, "Saison N"}, {2, "Saison N-1"}, {3, "En commande"}, {4, "Saison N+1"})
+        For Each m In {({101, 20, 11, 1}), ({102, 120, 12, 1}), ({103, 120, 13, 1}), ({104, 20, 12, 2}), ({105, 20, 11, 4}), ({106, 120, 12, 3})}
+            Db.Insert("Model", "id, nom, idSCat, idFourn", {m(0), "M" & m(0), m(1), m(2)})
+            Db.Insert("Article", "id, idMod", {m(0), m(0)})
+            Db.Insert("Mod_Crit", "idMod, idCrit", {m(0), m(3)})
+        Next
+        ' March 2025 and March 2026 at store 1 (A 500, B 450 and C 50 on criterion N), March 2026 at store 2.
+        Sales({#2025-03-10#, 1, 101, 2, 100, 40}, {#2025-03-12#, 1, 102, 1, 300, 150}, {#2025-03-20#, 1, 104, 1, 500, 270},
+              {#2026-03-05#, 1, 101, 3, 100, 50}, {#2026-03-06#, 1, 102, 1, 150, 75}, {#2026-03-07#, 1, 103, 1, 50, 30},
+              {#2026-03-05#, 2, 101, 1, 100, 40})
+        Db.Insert("StockMag", "idMag, idArt, quantite, prixAchatMoy", {1, 101, 10, 40}, {1, 102, 5, 60}, {1, 103, 2, 30},
+                  {1, 104, 4, 50}, {1, 105, 3, 20}, {2, 101, 1, 40})
+        Db.Insert("Commande", "id, idMag", {1, 1}, {2, 2})
+        Db.Insert("LigneCom", "idCommande, idArt, quantite, quantiteLivree, prixAchat", {1, 106, 10, 4, 25}, {1, 106, 3, 3, 25},
+                  {1, 101, 5, 0, 40}, {2, 106, 100, 0, 25})
+        Db.Insert("Objectif", "idMag, date, montant", {1, #2026-03-01#, 10000}, {1, #2026-03-20#, 2000})
+        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, "032026", 2, 60, 1000}, {1, "042026", 2, 50, 900})
+        Db.Insert("BRARERA_GPSFourn", "idMag, mois, idFourn, obj, marge", {1, "032026", 11, 40, 500}, {1, "032026", 13, 10, 50})
+    End Sub
+
+    <Fact>
+    Public Sub ParametersRoundTripThroughTheConfigFile()
+        Config(1, 30)
+        Ui.Answer("frmGPSStart", Sub(f)
+                                     Pick(f, "cbCritN", "Saison N") : Pick(f, "cbCrit2", "Saison N-1")
+                                     Pick(f, "cbCrit3", "En commande") : Pick(f, "cbCritNP1", "Saison N+1")
+                                     Find(Of RadioButton)(f, "rbPeriod2").Checked = True
+                                     Find(Of TextBox)(f, "tbMaxFourn").Text = "2"
+                                     Click(f, "ButtonOk")
+                                 End Sub)
+        Ui.Run(Sub() ModuleLoader.Invoke("ParamGPS", "frmDetail"))
+        Dim x = XElement.Load(ConfigFile)
+        Assert.Equal({"2", "1", "2", "3", "4", "2"}, {"periodNumber", "critN", "crit2", "crit3", "critNP1", "maxFourn"}.Select(Function(n) x.Element(n).Value))
+
+        ' Shown again as saved; a change closed without OK leaves the file.
+        Dim shown As String = Nothing
+        Ui.Answer("frmGPSStart", Sub(f)
+                                     shown = String.Join("|", Find(Of ComboBox)(f, "cbCritN").Text, Find(Of ComboBox)(f, "cbCrit3").Text,
+                                                         Find(Of RadioButton)(f, "rbPeriod2").Checked, Find(Of TextBox)(f, "tbMaxFourn").Text)
+                                     Find(Of TextBox)(f, "tbMaxFourn").Text = "9"
+                                     f.Close()
+                                 End Sub)
+        Ui.Run(Sub() ModuleLoader.Invoke("ParamGPS", "frmDetail"))
+        Assert.Equal("Saison N|En commande|True|2", shown)
+        Assert.Equal("2", XElement.Load(ConfigFile).Element("maxFourn").Value)
+    End Sub
+
+    <Fact>
+    Public Sub FirstRunAsksTheParametersAndCancellingTheStoresRunsNothing()
+        Config(1, 30, critN:=-1)
+        Ui.Answer("frmGPSStart", Sub(f)
+                                     Pick(f, "cbCritN", "Saison N")
+                                     Click(f, "ButtonOk")
+                                 End Sub)
+        Ui.Answer("frmElemSelect", "btCancel")
+        Ui.Run(Sub() ModuleLoader.Invoke("GPS", "frmDetail"))
+        Assert.Equal("1", XElement.Load(ConfigFile).Element("critN").Value)
+        Ui.Answer("frmElemSelect", "btCancel")
+        Ui.Run(Sub() ModuleLoader.Invoke("ObjGPS", "frmDetail"))
+        Assert.Empty(Directory.GetFiles(Folder, "GPS_*.xls"))
+    End Sub
+
+    <Fact>
+    Public Sub ObjectivesTypedInTheGridAreSavedAndShownAgain()
+        Config(1, 2)
+        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, "022026", 12, 40, 300}, {2, "022026", 2, 99, 9})
+        ' Grid rows: 0 months, 1 captions, 2 total, then the lines (Robes 3, Cat 31 4, Pulls 5); February in columns 2-3.
+        Dim seen As New List(Of Object)
+        Ui.Answer("frmElemSelect", Sub(f) Choose(f, "Magasin 1"))
+        Ui.Answer("frmGPSObj", Sub(f)
+                                   Dim g = Grid(f)
+                                   seen.AddRange({g(5, 2), g(2, 2)})
+                                   Type(f, 3, 2, "25") : Type(f, 3, 3, "1200") : Type(f, 4, 4, "12,5")
+                                   seen.AddRange({g(3, 2), g(2, 2), g(2, 4)})
+                                   Click(f, "btOK")
+                               End Sub)
+        Ui.Answer("frmGPSObj", Sub(f)
+                                   seen.AddRange({Grid(f)(3, 0), Grid(f)(4, 0), Grid(f).Rows.Count})
+                                   Type(f, 3, 2, "30")
+                                   Click(f, "btOK")
+                               End Sub)
+        Ui.Run(Sub() ModuleLoader.Invoke("ObjGPS", "frmDetail"))
+        Assert.Equal(New Object() {0.4D, 0.4D, 0.25D, 0.65D, 0.725D, "Fourn A", "Fourn B", 5}, seen)
+        ' Saved (objective in percent / margin) for that store and month; the other store's are left.
+        Dim saved = Function(t As String, mag As Integer, mois As String, id As Integer) Db.Scalar(
+            "SELECT CAST(obj AS VARCHAR(20)) + '/' + ISNULL(CAST(marge AS VARCHAR(20)), '-') FROM BRARERA_GPS" & t &
+            " WHERE idMag = @p0 AND mois = @p1 AND " & If(t = "Categ", "idCat", "idFourn") & " = @p2", mag, mois, id)
+        Assert.Equal(New Object() {"25.00/1200.00", "40.00/300.00", "12.50/-", "60.00/1000.00", "99.00/9.00", "30.00/-"},
+                     {saved("Categ", 1, "022026", 2), saved("Categ", 1, "022026", 12), saved("Categ", 1, "032026", 31),
+                      saved("Categ", 1, "032026", 2), saved("Categ", 2, "022026", 2), saved("Fourn", 1, "022026", 11)})
+
+        ' Reopened (the store is chosen already): the saved objectives in percent, with their total.
+        seen.Clear()
+        Ui.Answer("frmElemSelect", "btOK")
+        For Each at In {({3, 2, 4, 4, 2, 2}), ({3, 2})}
+            Ui.Answer("frmGPSObj", Sub(f)
+                                       For i = 0 To at.Length - 1 Step 2 : seen.Add(Grid(f)(at(i), at(i + 1))) : Next
+                                       f.Close()
+                                   End Sub)
+        Next
+        Ui.Run(Sub() ModuleLoader.Invoke("ObjGPS", "frmDetail"))
+        Assert.Equal(New Object() {0.25D, 0.125D, 0.65D, 0.3D}, seen)
+    End Sub
+
+    <Fact>
+    Public Sub WorkbookOfEachStoreFebruaryToAugust()
+        Config(1, 2)
+        Gps("Magasin 1", "Magasin 2")
+        Dim b = Book("Magasin 1"), c = b(0), f = b(1)
+        Assert.Equal(New Object() {"Magasin 1", "février 2026 - août 2026", "mars 2026", "août 2026", "Robes", "Robes"},
+                     {c(0, 3).Value, c(0, 11).Value, c(6, 9).Value, c(6, 49).Value, c(10, 0).Value, c(49, 0).Value})
+        ' Table 1, March (columns 9-14): share and ratio N-1, objective and its margin, share and margin N; row 8 the totals.
+        Cells(c, {8, 9, 1000}, {10, 9, 0.7}, {10, 10, 700 / 350}, {12, 9, 0.3}, {12, 10, 2}, {8, 11, 12000}, {10, 11, 0.6}, {10, 12, 1000},
+              {8, 13, 500}, {10, 13, 0.6}, {10, 14, 300 / 1.2 - 150}, {12, 13, 0.4}, {12, 14, 200 / 1.2 - 105}, {8, 19, 0})
+        Assert.Null(c(10, 19).Value)
+        ' Suppliers A and B (C is past the maximum): share and margin N-1, objective, share and ratio N.
+        Assert.Equal(New Object() {"Fourn A", "Fourn B", Nothing}, {f(10, 0).Value, f(11, 0).Value, f(12, 0).Value})
+        Cells(f, {8, 9, 500}, {10, 9, 0.4}, {10, 10, 200 / 1.2 - 80}, {11, 9, 0.6}, {11, 10, 300 / 1.2 - 150}, {8, 11, 12000}, {10, 11, 0.4},
+              {10, 12, 500}, {8, 13, 500}, {10, 13, 0.6}, {10, 14, 300 / 150}, {11, 13, 0.3}, {11, 14, 150 / 75})
+        ' Table 2: stock N (column 1), crit. 2 (2), PAM (5), on order (6 amount, 8 quantity), N+1 (39); total row 79.
+        Cells(c, {49, 1, 400}, {49, 2, 200}, {49, 5, 40}, {49, 39, 60}, {51, 1, 360}, {51, 5, 360 / 7}, {51, 6, 150}, {51, 8, 6},
+              {79, 1, 760}, {79, 2, 200}, {79, 6, 150}, {79, 8, 6}, {79, 39, 60})
+        Assert.Equal(New Object() {"Stocks", "Fourn A", "Fourn B"}, {f(20, 0).Value, f(21, 0).Value, f(22, 0).Value})
+        Cells(f, {21, 1, 400}, {21, 5, 40}, {21, 39, 60}, {22, 1, 300}, {22, 2, 200}, {22, 5, 60}, {22, 6, 150}, {22, 8, 6})
+        b = Book("Magasin 2")
+        Assert.Equal(New Object() {"Magasin 2", "Fourn A", Nothing}, {b(0)(0, 3).Value, b(1)(10, 0).Value, b(1)(11, 0).Value})
+        Cells(b(0), {8, 13, 100}, {10, 13, 1}, {49, 1, 40}, {51, 6, 2500}, {51, 8, 100})
+    End Sub
+
+    <Fact>
+    Public Sub MonthsFollowThePeriodAcrossTheYearEnd()
+        Sales({#2025-08-10#, 1, 101, 1, 100, 40}, {#2026-01-01#, 1, 101, 1, 100, 40}, {#2026-01-20#, 1, 101, 1, 200, 80},
+              {#2026-02-10#, 1, 102, 1, 300, 100}, {#2026-10-05#, 1, 101, 1, 120, 50})
+        Db.Insert("Objectif", "idMag, date, montant", {1, #2027-01-05#, 5000})
+        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, "012027", 2, 70, 800})
+        Config(2, 2)
+        Gps("Magasin 1")
+        Dim b = Book("Magasin 1"), c = b(0), f = b(1)
+        Assert.Equal(New Object() {"août 2026 - février 2027", "janvier 2027", "février 2027"}, {c(0, 11).Value, c(6, 41).Value, c(6, 49).Value})
+        ' August (columns 1-6), October (17-22), January (41-46), February (49-54).
+        Cells(c, {8, 1, 100}, {8, 21, 120}, {10, 21, 1}, {10, 22, 120 / 1.2 - 50}, {8, 41, 300}, {10, 41, 1}, {10, 42, 300 / 120},
+              {8, 43, 5000}, {10, 43, 0.7}, {10, 44, 800}, {8, 49, 300}, {12, 49, 1}, {12, 50, 3})
+        Cells(f, {8, 41, 300}, {10, 41, 1}, {10, 42, 300 / 1.2 - 120}, {8, 49, 300}, {11, 49, 1}, {11, 50, 300 / 1.2 - 100})
+
+        ' Full year 2026: a sale on 1 January 2026 is this year's (column 5), not last year's (column 1).
+        Config(3, 2)
+        For Each x In Directory.GetFiles(Folder, "GPS_*.xls") : File.Delete(x) : Next
+        Gps("Magasin 1")
+        c = Book("Magasin 1")(0)
+        Assert.Equal("décembre 2026", c(6, 89).Value)
+        Cells(c, {8, 1, 0}, {8, 5, 300}, {8, 13, 300}, {8, 17, 1000})
+    End Sub
+
+    <Fact>
+    Public Sub SupplierCutKeepsTheStoresLargestOnCriterionN()
+        ' B leads on all criteria (model 104) and with store 2's sales, not on criterion N at store 1.
+        Sales({#2026-03-08#, 2, 102, 10, 100, 50})
+        Config(1, 1)
+        Gps("Magasin 1")
+        Dim f = Book("Magasin 1")(1)
+        Assert.Equal(New Object() {"Fourn A", Nothing, "Stocks", "Fourn A", Nothing}, {f(10, 0).Value, f(11, 0).Value, f(19, 0).Value, f(20, 0).Value, f(21, 1).Value})
+        Cells(f, {8, 9, 500}, {10, 9, 0.4}, {10, 11, 0.4}, {20, 1, 400})
+    End Sub
+
+    <Fact>
+    Public Sub ZeroCostLinesGiveZeroAndNoPriceWithoutQuantity()
+        Sales({#2025-03-10#, 2, 101, 1, 100, 0}, {#2026-03-08#, 2, 102, 1, 100, 0})
+        Db.Insert("StockMag", "idMag, idArt, quantite, prixAchatMoy", {2, 102, 0, 60})
+        Config(1, 2)
+        Gps("Magasin 2")
+        Dim b = Book("Magasin 2"), c = b(0), f = b(1)
+        ' Robes' ratio N-1, B's ratio N, Pulls' stock of no quantity (no PAM).
+        Cells(c, {10, 9, 1}, {10, 10, 0}, {51, 1, 0})
+        Assert.Equal(New Object() {"Fourn B", Nothing}, {f(11, 0).Value, c(51, 5).Value})
+        Cells(f, {11, 13, 0.5}, {11, 14, 0})
+    End Sub
+
+    Private Shared Sub Gps(ParamArray stores As String())
+        Assert.True(Today >= #2026-08-01# AndAlso Today.Year = 2026, "The seasons are Today's: these figures are for a day of Aug-Dec 2026.")
+        Dim errors As New List(Of String)
+        Ui.Answer("frmElemSelect", Sub(f) Choose(f, stores))
+        ' Mono's Process.Start fails to open the saved book: the module reports it, once per store.
+        For Each s In stores
+            Ui.Answer("SyvozaMessage", Sub(f)
+                                           errors.Add(Find(Of TextBox)(f, "txtDetail").Text)
+                                           Click(f, "btnOK")
+                                       End Sub)
+        Next
+        Ui.Run(Sub() ModuleLoader.Invoke("GPS", "frmDetail"))
+        Assert.True(stores.All(Function(s) Directory.GetFiles(Folder, "GPS_" & s & "_*.xls").Length = 1), String.Join(vbLf, errors))
+    End Sub
+
+    Private Shared Sub Choose(f As Form, ParamArray names As String())
+        Dim l = Find(Of CheckedListBox)(f, "lstElems")
+        For Each n In names : l.SetItemChecked(l.Items.IndexOf(n), True) : Next
+        Click(f, "btOK")
+    End Sub
+
+    Private Shared Sub Pick(f As Form, combo As String, text As String)
+        Dim cb = Find(Of ComboBox)(f, combo)
+        cb.SelectedIndex = cb.FindStringExact(text)
+    End Sub
+
+    Private Shared Function Grid(f As Form) As C1FlexGrid
+        Return Find(Of C1FlexGrid)(f, "fgObj")
+    End Function
+
+    Private Shared Sub Type(f As Form, row As Integer, col As Integer, text As String)
+        Dim v = DirectCast(Grid(f).Controls(0), DataGridView)
+        v.CurrentCell = v(col, row)
+        v.BeginEdit(True)
+        v.EditingControl.Text = text
+        v.EndEdit()
+    End Sub
+
+    Private Shared Sub Sales(ParamArray rows As Object()())
+        Db.Insert("StatVente", "date, idMag, idMod, quantite, prixVente, prixAchat", rows)
+    End Sub
+
+    Private Shared Sub Config(period As Integer, maxFourn As Integer, Optional critN As Integer = 1)
+        Call New XElement("cGPSConfig", New XElement("periodNumber", period), New XElement("critN", critN), New XElement("crit2", 2),
+                          New XElement("crit3", 3), New XElement("critNP1", 4), New XElement("maxFourn", maxFourn)).Save(ConfigFile)
+    End Sub
+
+    ''' <summary>The store's workbook: its categories and suppliers sheets.</summary>
+    Private Shared Function Book(store As String) As XLSheet()
+        Dim b As New C1XLBook
+        b.Load(Directory.GetFiles(Folder, "GPS_" & store & "_*.xls").Single())
+        Return {b.Sheets(0), b.Sheets(1)}
+    End Function
+
+    ''' <summary>Checks cells given as {row, col, value}, to 2 decimals.</summary>
+    Private Shared Sub Cells(sheet As XLSheet, ParamArray cells As Double()())
+        For Each x In cells
+            Dim v = sheet(CInt(x(0)), CInt(x(1))).Value
+            Assert.True(v IsNot Nothing AndAlso Math.Abs(CDbl(v) - x(2)) < 0.005, $"{sheet.Name} ({x(0)},{x(1)}): expected {x(2)}, got {If(v, "nothing")}")
+        Next
+    End Sub
+End Class
