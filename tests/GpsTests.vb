@@ -4,9 +4,9 @@ Imports C1.C1Excel
 Imports C1.Win.C1FlexGrid
 Imports Host
 
-' Jobs 7-9 (GPS parameters, objectives, workbook) from frmDetail's entries, on a day of Aug-Dec 2026: "Février à
-' août" is Feb-Aug 2026, "Août à février" Aug 2026-Feb 2027. Stores 1-2, suppliers A-C (11-13); criteria 1 N, 2 N-1,
-' 3 on order, 4 N+1; categories 2 (sheet row 10) and 12 (row 12); an article's id is its model's id.
+' Jobs 7-9 (GPS parameters, objectives, workbook) from frmDetail's entries, dated in Today's seasons (Season). Stores
+' 1-2, suppliers A-C (11-13); criteria 1 N, 2 N-1, 3 on order, 4 N+1; categories 2 (sheet row 10) and 12 (row 12); an
+' article's id is its model's id.
 Public Class GpsTests
     Private Shared ReadOnly Folder As String = Application.StartupPath
     Private Shared ReadOnly ConfigFile As String = Path.Combine(Folder, "ExtZalrino.configGSP.xml")
@@ -29,18 +29,19 @@ Public Class GpsTests
             Db.Insert("Article", "id, idMod", {m(0), m(0)})
             Db.Insert("Mod_Crit", "idMod, idCrit", {m(0), m(3)})
         Next
-        ' March 2025 and March 2026 at store 1 (A 500, B 450 and C 50 on criterion N), March 2026 at store 2.
-        Sales({#2025-03-10#, 1, 101, 2, 100, 40}, {#2025-03-12#, 1, 102, 1, 300, 150}, {#2025-03-20#, 1, 104, 1, 500, 270},
-              {#2026-03-05#, 1, 101, 3, 100, 50}, {#2026-03-06#, 1, 102, 1, 150, 75}, {#2026-03-07#, 1, 103, 1, 50, 30},
-              {#2026-03-05#, 2, 101, 1, 100, 40})
+        ' March N-1 and N at store 1 (A 500, B 450 and C 50 on criterion N), March N at store 2 ("Février à août").
+        Sales({Season(1, -11, 10), 1, 101, 2, 100, 40}, {Season(1, -11, 12), 1, 102, 1, 300, 150}, {Season(1, -11, 20), 1, 104, 1, 500, 270},
+              {Season(1, 1, 5), 1, 101, 3, 100, 50}, {Season(1, 1, 6), 1, 102, 1, 150, 75}, {Season(1, 1, 7), 1, 103, 1, 50, 30},
+              {Season(1, 1, 5), 2, 101, 1, 100, 40})
         Db.Insert("StockMag", "idMag, idArt, quantite, prixAchatMoy", {1, 101, 10, 40}, {1, 102, 5, 60}, {1, 103, 2, 30},
                   {1, 104, 4, 50}, {1, 105, 3, 20}, {2, 101, 1, 40})
         Db.Insert("Commande", "id, idMag", {1, 1}, {2, 2})
         Db.Insert("LigneCom", "idCommande, idArt, quantite, quantiteLivree, prixAchat", {1, 106, 10, 4, 25}, {1, 106, 3, 3, 25},
                   {1, 101, 5, 0, 40}, {2, 106, 100, 0, 25})
-        Db.Insert("Objectif", "idMag, date, montant", {1, #2026-03-01#, 10000}, {1, #2026-03-20#, 2000})
-        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, "032026", 2, 60, 1000}, {1, "042026", 2, 50, 900})
-        Db.Insert("BRARERA_GPSFourn", "idMag, mois, idFourn, obj, marge", {1, "032026", 11, 40, 500}, {1, "032026", 13, 10, 50})
+        Db.Insert("Objectif", "idMag, date, montant", {1, Season(1, 1), 10000}, {1, Season(1, 1, 20), 2000})
+        Dim k = Text(1, 1, "MMyyyy")
+        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, k, 2, 60, 1000}, {1, Text(1, 2, "MMyyyy"), 2, 50, 900})
+        Db.Insert("BRARERA_GPSFourn", "idMag, mois, idFourn, obj, marge", {1, k, 11, 40, 500}, {1, k, 13, 10, 50})
     End Sub
 
     <Fact>
@@ -88,7 +89,8 @@ Public Class GpsTests
     <Fact>
     Public Sub ObjectivesTypedInTheGridAreSavedAndShownAgain()
         Config(1, 2)
-        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, "022026", 12, 40, 300}, {2, "022026", 2, 99, 9})
+        Dim feb = Text(1, 0, "MMyyyy"), mar = Text(1, 1, "MMyyyy")
+        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, feb, 12, 40, 300}, {2, feb, 2, 99, 9})
         ' Grid rows: 0 months, 1 captions, 2 total, then the lines (Robes 3, Cat 31 4, Pulls 5); February in columns 2-3.
         Dim seen As New List(Of Object)
         Ui.Answer("frmElemSelect", Sub(f) Choose(f, "Magasin 1"))
@@ -111,8 +113,8 @@ Public Class GpsTests
             "SELECT CAST(obj AS VARCHAR(20)) + '/' + ISNULL(CAST(marge AS VARCHAR(20)), '-') FROM BRARERA_GPS" & t &
             " WHERE idMag = @p0 AND mois = @p1 AND " & If(t = "Categ", "idCat", "idFourn") & " = @p2", mag, mois, id)
         Assert.Equal(New Object() {"25.00/1200.00", "40.00/300.00", "12.50/-", "60.00/1000.00", "99.00/9.00", "30.00/-"},
-                     {saved("Categ", 1, "022026", 2), saved("Categ", 1, "022026", 12), saved("Categ", 1, "032026", 31),
-                      saved("Categ", 1, "032026", 2), saved("Categ", 2, "022026", 2), saved("Fourn", 1, "022026", 11)})
+                     {saved("Categ", 1, feb, 2), saved("Categ", 1, feb, 12), saved("Categ", 1, mar, 31),
+                      saved("Categ", 1, mar, 2), saved("Categ", 2, feb, 2), saved("Fourn", 1, feb, 11)})
 
         ' Reopened (the store is chosen already): the saved objectives in percent, with their total.
         seen.Clear()
@@ -132,7 +134,7 @@ Public Class GpsTests
         Config(1, 2)
         Gps("Magasin 1", "Magasin 2")
         Dim b = Book("Magasin 1"), c = b(0), f = b(1)
-        Assert.Equal(New Object() {"Magasin 1", "février 2026 - août 2026", "mars 2026", "août 2026", "Robes", "Robes"},
+        Assert.Equal(New Object() {"Magasin 1", Text(1, 0) & " - " & Text(1, 6), Text(1, 1), Text(1, 6), "Robes", "Robes"},
                      {c(0, 3).Value, c(0, 11).Value, c(6, 9).Value, c(6, 49).Value, c(10, 0).Value, c(49, 0).Value})
         ' Table 1, March (columns 9-14): share and ratio N-1, objective and its margin, share and margin N; row 8 the totals.
         Cells(c, {8, 9, 1000}, {10, 9, 0.7}, {10, 10, 700 / 350}, {12, 9, 0.3}, {12, 10, 2}, {8, 11, 12000}, {10, 11, 0.6}, {10, 12, 1000},
@@ -154,32 +156,34 @@ Public Class GpsTests
 
     <Fact>
     Public Sub MonthsFollowThePeriodAcrossTheYearEnd()
-        Sales({#2025-08-10#, 1, 101, 1, 100, 40}, {#2026-01-01#, 1, 101, 1, 100, 40}, {#2026-01-20#, 1, 101, 1, 200, 80},
-              {#2026-02-10#, 1, 102, 1, 300, 100}, {#2026-10-05#, 1, 101, 1, 120, 50})
-        Db.Insert("Objectif", "idMag, date, montant", {1, #2027-01-05#, 5000})
-        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, "012027", 2, 70, 800})
+        Sales({Season(2, -12, 10), 1, 101, 1, 100, 40}, {Season(2, -7), 1, 101, 1, 100, 40}, {Season(2, -7, 20), 1, 101, 1, 200, 80},
+              {Season(2, -6, 10), 1, 102, 1, 300, 100}, {Season(2, 2, 5), 1, 101, 1, 120, 50})
+        Db.Insert("Objectif", "idMag, date, montant", {1, Season(2, 5, 5), 5000})
+        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, Text(2, 5, "MMyyyy"), 2, 70, 800})
         Config(2, 2)
         Gps("Magasin 1")
         Dim b = Book("Magasin 1"), c = b(0), f = b(1)
-        Assert.Equal(New Object() {"août 2026 - février 2027", "janvier 2027", "février 2027"}, {c(0, 11).Value, c(6, 41).Value, c(6, 49).Value})
+        Assert.Equal(New Object() {Text(2, 0) & " - " & Text(2, 6), Text(2, 5), Text(2, 6)}, {c(0, 11).Value, c(6, 41).Value, c(6, 49).Value})
         ' August (columns 1-6), October (17-22), January (41-46), February (49-54).
         Cells(c, {8, 1, 100}, {8, 21, 120}, {10, 21, 1}, {10, 22, 120 / 1.2 - 50}, {8, 41, 300}, {10, 41, 1}, {10, 42, 300 / 120},
               {8, 43, 5000}, {10, 43, 0.7}, {10, 44, 800}, {8, 49, 300}, {12, 49, 1}, {12, 50, 3})
         Cells(f, {8, 41, 300}, {10, 41, 1}, {10, 42, 300 / 1.2 - 120}, {8, 49, 300}, {11, 49, 1}, {11, 50, 300 / 1.2 - 100})
 
-        ' Full year 2026: a sale on 1 January 2026 is this year's (column 5), not last year's (column 1).
+        ' Full year, with sales of its own: one on 1 January is this year's (column 5), not last year's (column 1).
         Config(3, 2)
         For Each x In Directory.GetFiles(Folder, "GPS_*.xls") : File.Delete(x) : Next
+        Db.Clear("StatVente")
+        Sales({Season(3), 1, 101, 1, 100, 40}, {Season(3, 0, 20), 1, 101, 1, 200, 80}, {Season(3, 1, 10), 1, 102, 1, 300, 100}, {Season(3, -10), 1, 104, 2, 500, 270})
         Gps("Magasin 1")
         c = Book("Magasin 1")(0)
-        Assert.Equal("décembre 2026", c(6, 89).Value)
+        Assert.Equal(Text(3, 11), c(6, 89).Value)
         Cells(c, {8, 1, 0}, {8, 5, 300}, {8, 13, 300}, {8, 17, 1000})
     End Sub
 
     <Fact>
     Public Sub SupplierCutKeepsTheStoresLargestOnCriterionN()
         ' B leads on all criteria (model 104) and with store 2's sales, not on criterion N at store 1.
-        Sales({#2026-03-08#, 2, 102, 10, 100, 50})
+        Sales({Season(1, 1, 8), 2, 102, 10, 100, 50})
         Config(1, 1)
         Gps("Magasin 1")
         Dim f = Book("Magasin 1")(1)
@@ -189,7 +193,7 @@ Public Class GpsTests
 
     <Fact>
     Public Sub ZeroCostLinesGiveZeroAndNoPriceWithoutQuantity()
-        Sales({#2025-03-10#, 2, 101, 1, 100, 0}, {#2026-03-08#, 2, 102, 1, 100, 0})
+        Sales({Season(1, -11, 10), 2, 101, 1, 100, 0}, {Season(1, 1, 8), 2, 102, 1, 100, 0})
         Db.Insert("StockMag", "idMag, idArt, quantite, prixAchatMoy", {2, 102, 0, 60})
         Config(1, 2)
         Gps("Magasin 2")
@@ -201,7 +205,6 @@ Public Class GpsTests
     End Sub
 
     Private Shared Sub Gps(ParamArray stores As String())
-        Assert.True(Today >= #2026-08-01# AndAlso Today.Year = 2026, "The seasons are Today's: these figures are for a day of Aug-Dec 2026.")
         Dim errors As New List(Of String)
         Ui.Answer("frmElemSelect", Sub(f) Choose(f, stores))
         ' Mono's Process.Start fails to open the saved book: the module reports it, once per store.
@@ -214,6 +217,16 @@ Public Class GpsTests
         Ui.Run(Sub() ModuleLoader.Invoke("GPS", "frmDetail"))
         Assert.True(stores.All(Function(s) Directory.GetFiles(Folder, "GPS_" & s & "_*.xls").Length = 1), String.Join(vbLf, errors))
     End Sub
+
+    ' Day d of month n of period p's season, which the module starts from Today; that month as a heading or a key.
+    Private Shared Function Season(p As Integer, Optional n As Integer = 0, Optional d As Integer = 1) As Date
+        Dim m = {2, 8, 1}(p - 1)
+        Return New Date(If(Today.Month >= m, Today.Year, Today.Year - 1), m, d).AddMonths(n)
+    End Function
+
+    Private Shared Function Text(p As Integer, n As Integer, Optional format As String = "MMMM yyyy") As String
+        Return Season(p, n).ToString(format, New Globalization.CultureInfo("fr-FR"))
+    End Function
 
     Private Shared Sub Choose(f As Form, ParamArray names As String())
         Dim l = Find(Of CheckedListBox)(f, "lstElems")

@@ -113,23 +113,24 @@ Public Module Ui
 End Module
 
 Public Module Db
-    ''' <summary>Runs a statement with its values as parameters @p0, @p1, ...</summary>
-    Public Function Exec(sql As String, ParamArray values As Object()) As Integer
+    ''' <summary>A statement with its values as parameters @p0, @p1, ...</summary>
+    Private Function Command(sql As String, values As Object()) As SqlCommand
         Ui.Start()
-        Using cmd As New SqlCommand(sql, gTxMgr.cx)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
+        Dim cmd As New SqlCommand(sql, gTxMgr.cx)
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Return cmd
+    End Function
+
+    Public Function Exec(sql As String, ParamArray values As Object()) As Integer
+        Using cmd = Command(sql, values)
             Return cmd.ExecuteNonQuery()
         End Using
     End Function
 
     Public Function Scalar(sql As String, ParamArray values As Object()) As Object
-        Ui.Start()
-        Using cmd As New SqlCommand(sql, gTxMgr.cx)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
+        Using cmd = Command(sql, values)
             Return cmd.ExecuteScalar()
         End Using
     End Function
