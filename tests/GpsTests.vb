@@ -4,17 +4,14 @@ Imports C1.C1Excel
 Imports C1.Win.C1FlexGrid
 Imports Host
 
-' Jobs 7-9 (GPS parameters, objectives, workbook) from frmDetail's entries, dated in Today's seasons (Season). Stores
-' 1-2, suppliers A-C (11-13); criteria 1 N, 2 N-1, 3 on order, 4 N+1; categories 2 (sheet row 10) and 12 (row 12); an
-' article's id is its model's id.
+' Jobs 7-9 (GPS parameters, objectives, workbook) from frmDetail's entries. Stores 1-2, suppliers A-C (11-13); criteria
+' 1 N, 2 N-1, 3 on order, 4 N+1; categories 2 (sheet row 10) and 12 (row 12); an article's id is its model's id.
 Public Class GpsTests
     Private Shared ReadOnly Folder As String = Application.StartupPath
     Private Shared ReadOnly ConfigFile As String = Path.Combine(Folder, "ExtZalrino.configGSP.xml")
 
     Public Sub New()
         Ui.Start()
-        ' The module works in Application.StartupPath, the runner's folder under xunit.console.
-        If Folder <> ModuleLoader.ModuleFolder.TrimEnd("/"c) Then File.Copy(Path.Combine(ModuleLoader.ModuleFolder, "GPS.xls"), Path.Combine(Folder, "GPS.xls"), True)
         For Each f In Directory.GetFiles(Folder, "GPS_*.xls") : File.Delete(f) : Next
         Db.Clear("FournMag", "Categorie", "SousCategorie", "Model", "Article", "StockMag", "StatVente", "Critere", "Mod_Crit",
                  "Objectif", "Commande", "LigneCom", "BRARERA_GPSCateg", "BRARERA_GPSFourn", "filterMag")
@@ -29,16 +26,16 @@ Public Class GpsTests
             Db.Insert("Article", "id, idMod", {m(0), m(0)})
             Db.Insert("Mod_Crit", "idMod, idCrit", {m(0), m(3)})
         Next
-        ' March N-1 and N at store 1 (A 500, B 450 and C 50 on criterion N), March N at store 2 ("Février à août").
-        Sales({Season(1, -11, 10), 1, 101, 2, 100, 40}, {Season(1, -11, 12), 1, 102, 1, 300, 150}, {Season(1, -11, 20), 1, 104, 1, 500, 270},
-              {Season(1, 1, 5), 1, 101, 3, 100, 50}, {Season(1, 1, 6), 1, 102, 1, 150, 75}, {Season(1, 1, 7), 1, 103, 1, 50, 30},
-              {Season(1, 1, 5), 2, 101, 1, 100, 40})
+        ' March N-1 and N at store 1 (A 500, B 450 and C 50 on criterion N), March N at store 2.
+        Sales({Day(1, -11, 10), 1, 101, 2, 100, 40}, {Day(1, -11, 12), 1, 102, 1, 300, 150}, {Day(1, -11, 20), 1, 104, 1, 500, 270},
+              {Day(1, 1, 5), 1, 101, 3, 100, 50}, {Day(1, 1, 6), 1, 102, 1, 150, 75}, {Day(1, 1, 7), 1, 103, 1, 50, 30},
+              {Day(1, 1, 5), 2, 101, 1, 100, 40})
         Db.Insert("StockMag", "idMag, idArt, quantite, prixAchatMoy", {1, 101, 10, 40}, {1, 102, 5, 60}, {1, 103, 2, 30},
                   {1, 104, 4, 50}, {1, 105, 3, 20}, {2, 101, 1, 40})
         Db.Insert("Commande", "id, idMag", {1, 1}, {2, 2})
         Db.Insert("LigneCom", "idCommande, idArt, quantite, quantiteLivree, prixAchat", {1, 106, 10, 4, 25}, {1, 106, 3, 3, 25},
                   {1, 101, 5, 0, 40}, {2, 106, 100, 0, 25})
-        Db.Insert("Objectif", "idMag, date, montant", {1, Season(1, 1), 10000}, {1, Season(1, 1, 20), 2000})
+        Db.Insert("Objectif", "idMag, date, montant", {1, Day(1, 1), 10000}, {1, Day(1, 1, 20), 2000})
         Dim k = Text(1, 1, "MMyyyy")
         Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, k, 2, 60, 1000}, {1, Text(1, 2, "MMyyyy"), 2, 50, 900})
         Db.Insert("BRARERA_GPSFourn", "idMag, mois, idFourn, obj, marge", {1, k, 11, 40, 500}, {1, k, 13, 10, 50})
@@ -109,7 +106,7 @@ Public Class GpsTests
         Ui.Run(Sub() ModuleLoader.Invoke("ObjGPS", "frmDetail"))
         Assert.Equal(New Object() {0.4D, 0.4D, 0.25D, 0.65D, 0.725D, "Fourn A", "Fourn B", 5}, seen)
         ' Saved (objective in percent / margin) for that store and month; the other store's are left.
-        Dim saved = Function(t As String, mag As Integer, mois As String, id As Integer) Db.Scalar(
+        Dim saved = Function(t, mag, mois, id) Db.Scalar(
             "SELECT CAST(obj AS VARCHAR(20)) + '/' + ISNULL(CAST(marge AS VARCHAR(20)), '-') FROM BRARERA_GPS" & t &
             " WHERE idMag = @p0 AND mois = @p1 AND " & If(t = "Categ", "idCat", "idFourn") & " = @p2", mag, mois, id)
         Assert.Equal(New Object() {"25.00/1200.00", "40.00/300.00", "12.50/-", "60.00/1000.00", "99.00/9.00", "30.00/-"},
@@ -156,9 +153,9 @@ Public Class GpsTests
 
     <Fact>
     Public Sub MonthsFollowThePeriodAcrossTheYearEnd()
-        Sales({Season(2, -12, 10), 1, 101, 1, 100, 40}, {Season(2, -7), 1, 101, 1, 100, 40}, {Season(2, -7, 20), 1, 101, 1, 200, 80},
-              {Season(2, -6, 10), 1, 102, 1, 300, 100}, {Season(2, 2, 5), 1, 101, 1, 120, 50})
-        Db.Insert("Objectif", "idMag, date, montant", {1, Season(2, 5, 5), 5000})
+        Sales({Day(2, -12, 10), 1, 101, 1, 100, 40}, {Day(2, -7, 20), 1, 101, 3, 100, 40}, {Day(2, -6, 10), 1, 102, 1, 300, 100},
+              {Day(2, 2, 5), 1, 101, 1, 120, 50})
+        Db.Insert("Objectif", "idMag, date, montant", {1, Day(2, 5, 5), 5000})
         Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, Text(2, 5, "MMyyyy"), 2, 70, 800})
         Config(2, 2)
         Gps("Magasin 1")
@@ -169,11 +166,11 @@ Public Class GpsTests
               {8, 43, 5000}, {10, 43, 0.7}, {10, 44, 800}, {8, 49, 300}, {12, 49, 1}, {12, 50, 3})
         Cells(f, {8, 41, 300}, {10, 41, 1}, {10, 42, 300 / 1.2 - 120}, {8, 49, 300}, {11, 49, 1}, {11, 50, 300 / 1.2 - 100})
 
-        ' Full year, with sales of its own: one on 1 January is this year's (column 5), not last year's (column 1).
+        ' Full year, own sales: one on 1 January is this year's (column 5), not last year's (column 1).
         Config(3, 2)
         For Each x In Directory.GetFiles(Folder, "GPS_*.xls") : File.Delete(x) : Next
         Db.Clear("StatVente")
-        Sales({Season(3), 1, 101, 1, 100, 40}, {Season(3, 0, 20), 1, 101, 1, 200, 80}, {Season(3, 1, 10), 1, 102, 1, 300, 100}, {Season(3, -10), 1, 104, 2, 500, 270})
+        Sales({Day(3), 1, 101, 3, 100, 40}, {Day(3, 1, 10), 1, 102, 1, 300, 100}, {Day(3, -10), 1, 104, 2, 500, 270})
         Gps("Magasin 1")
         c = Book("Magasin 1")(0)
         Assert.Equal(Text(3, 11), c(6, 89).Value)
@@ -183,7 +180,7 @@ Public Class GpsTests
     <Fact>
     Public Sub SupplierCutKeepsTheStoresLargestOnCriterionN()
         ' B leads on all criteria (model 104) and with store 2's sales, not on criterion N at store 1.
-        Sales({Season(1, 1, 8), 2, 102, 10, 100, 50})
+        Sales({Day(1, 1, 8), 2, 102, 10, 100, 50})
         Config(1, 1)
         Gps("Magasin 1")
         Dim f = Book("Magasin 1")(1)
@@ -193,7 +190,7 @@ Public Class GpsTests
 
     <Fact>
     Public Sub ZeroCostLinesGiveZeroAndNoPriceWithoutQuantity()
-        Sales({Season(1, -11, 10), 2, 101, 1, 100, 0}, {Season(1, 1, 8), 2, 102, 1, 100, 0})
+        Sales({Day(1, -11, 10), 2, 101, 1, 100, 0}, {Day(1, 1, 8), 2, 102, 1, 100, 0})
         Db.Insert("StockMag", "idMag, idArt, quantite, prixAchatMoy", {2, 102, 0, 60})
         Config(1, 2)
         Gps("Magasin 2")
@@ -209,23 +206,21 @@ Public Class GpsTests
         Ui.Answer("frmElemSelect", Sub(f) Choose(f, stores))
         ' Mono's Process.Start fails to open the saved book: the module reports it, once per store.
         For Each s In stores
-            Ui.Answer("SyvozaMessage", Sub(f)
-                                           errors.Add(Find(Of TextBox)(f, "txtDetail").Text)
-                                           Click(f, "btnOK")
-                                       End Sub)
+            Ui.Answer("SyvozaMessage", Sub(f) errors.Add(Find(Of TextBox)(f, "txtDetail").Text))
+            Ui.Answer("SyvozaMessage", "btnOK")
         Next
         Ui.Run(Sub() ModuleLoader.Invoke("GPS", "frmDetail"))
         Assert.True(stores.All(Function(s) Directory.GetFiles(Folder, "GPS_" & s & "_*.xls").Length = 1), String.Join(vbLf, errors))
     End Sub
 
-    ' Day d of month n of period p's season, which the module starts from Today; that month as a heading or a key.
-    Private Shared Function Season(p As Integer, Optional n As Integer = 0, Optional d As Integer = 1) As Date
+    ' Day d of month n of period p's season, from Today as the module takes it; that month as text.
+    Private Shared Function Day(p As Integer, Optional n As Integer = 0, Optional d As Integer = 1) As Date
         Dim m = {2, 8, 1}(p - 1)
         Return New Date(If(Today.Month >= m, Today.Year, Today.Year - 1), m, d).AddMonths(n)
     End Function
 
-    Private Shared Function Text(p As Integer, n As Integer, Optional format As String = "MMMM yyyy") As String
-        Return Season(p, n).ToString(format, New Globalization.CultureInfo("fr-FR"))
+    Private Shared Function Text(p As Integer, n As Integer, Optional f As String = "MMMM yyyy") As String
+        Return Day(p, n).ToString(f)
     End Function
 
     Private Shared Sub Choose(f As Form, ParamArray names As String())
@@ -256,8 +251,8 @@ Public Class GpsTests
     End Sub
 
     Private Shared Sub Config(period As Integer, maxFourn As Integer, Optional critN As Integer = 1)
-        Call New XElement("cGPSConfig", New XElement("periodNumber", period), New XElement("critN", critN), New XElement("crit2", 2),
-                          New XElement("crit3", 3), New XElement("critNP1", 4), New XElement("maxFourn", maxFourn)).Save(ConfigFile)
+        Call <cGPSConfig><periodNumber><%= period %></periodNumber><critN><%= critN %></critN><crit2>2</crit2><crit3>3</crit3>
+                 <critNP1>4</critNP1><maxFourn><%= maxFourn %></maxFourn></cGPSConfig>.Save(ConfigFile)
     End Sub
 
     ''' <summary>The store's workbook: its categories and suppliers sheets.</summary>
