@@ -6,6 +6,8 @@
 '       the SELECT of that table or table view. If it holds the token {filter}, the BeforeFill conditions
 '       go there ("(c1) AND (c2)", or "1=1" when there is none); otherwise " WHERE (c1) AND (c2)" is appended.
 '       Conditions keep their SQL text as given and name the SELECT's underlying columns.
+'   Public Shared Function GetParameters(dataSetDef As String, tableOrViewName As String) As Object()
+'       the values of the SELECT's parameters @p0, @p1, ... in that order.
 '   Public Shared Function GetTableName(dataSetDef As String, tableName As String) As String
 '       the database table that rows of that table are written back to (Nothing for a read-only view);
 '       its key column is "id", an identity column that INSERT leaves out.
@@ -89,6 +91,9 @@ Namespace C1.Data
             Dim t As New DataTable(tableViewName)
             Using cmd As IDbCommand = Connect().CreateCommand()
                 cmd.CommandText = sql
+                For Each v In CType(Schema("GetParameters", DataSetDef, tableViewName), Object())
+                    AddParam(cmd, v)
+                Next
                 Using rd As IDataReader = cmd.ExecuteReader()
                     For i As Integer = 0 To rd.FieldCount - 1
                         t.Columns.Add(rd.GetName(i), rd.GetFieldType(i))

@@ -196,13 +196,9 @@ Namespace Syvoza.slCommun
 
         ''' <summary>SQL condition on column for the whole days from StartDate to EndDate.</summary>
         Public Function SearchInterval(column As String) As String
-            Return Interval(column, StartDate, EndDate)
-        End Function
-
-        Public Shared Function Interval(column As String, startDate As Date, endDate As Date) As String
             Return String.Format("{0} >= CONVERT(DATETIME, '{1}', 103) AND {0} < CONVERT(DATETIME, '{2}', 103)", column,
-                startDate.Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture),
-                endDate.Date.AddDays(1).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture))
+                StartDate.Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture),
+                EndDate.Date.AddDays(1).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture))
         End Function
 
         ''' <summary>Keeps this range for the data library (Syvoza.slDataLibrary.DataClass).</summary>

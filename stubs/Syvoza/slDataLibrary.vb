@@ -35,11 +35,15 @@ Namespace Syvoza.slDataLibrary
                         " LEFT JOIN FournMag f ON f.id = m.idFourn" &
                         " LEFT JOIN SousCategorie sc ON sc.id = m.idSCat" &
                         " LEFT JOIN Categorie c ON c.id = sc.idCat" &
-                        " WHERE " & Syvoza.slCommun.ucDateRange.Interval("vm.date", Syvoza.slCommun.ucDateRange.StoredStartDate, Syvoza.slCommun.ucDateRange.StoredEndDate) &
-                        " AND vm.idmag IN (SELECT id FROM filterMag WHERE uid = " & CInt(Syvoza.slConnect.defs.gDBConfigMgr.userId) & ")" &
+                        " WHERE vm.date >= @p0 AND vm.date < @p1 AND vm.idmag IN (SELECT id FROM filterMag WHERE uid = @p2)" &
                         ") v WHERE {filter} GROUP BY idArt, fourn, nomMod, cat, SCat, couleur, taille, longueur, pa, pv"
             End Select
             Throw New ArgumentException("Unknown table: " & tableOrViewName)
+        End Function
+
+        Public Shared Function GetParameters(dataSetDef As String, tableOrViewName As String) As Object()
+            If Not String.Equals(tableOrViewName, "RechVenteManque", StringComparison.OrdinalIgnoreCase) Then Return {}
+            Return {Syvoza.slCommun.ucDateRange.StoredStartDate.Date, Syvoza.slCommun.ucDateRange.StoredEndDate.Date.AddDays(1), Syvoza.slConnect.defs.gDBConfigMgr.userId}
         End Function
 
         Public Shared Function GetTableName(dataSetDef As String, tableName As String) As String
