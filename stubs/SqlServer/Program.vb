@@ -27,6 +27,7 @@ Module Program
         Console.WriteLine("listening on 127.0.0.1:" & port)
         Do
             Dim c = l.AcceptTcpClient()
+            c.NoDelay = True
             Dim th As New Thread(Sub() Serve(c)) With {.IsBackground = True}
             th.Start()
         Loop
