@@ -20,7 +20,6 @@ if [ -z "$DISPLAY" ]; then
   export DISPLAY=:$n; sleep 1
   echo "Xvfb on DISPLAY=:$n"
 fi
-# The spreadsheet program stand-in (records the paths in $OPENER_LOG, default $out/opened.log).
-export PATH="$out:$PATH" MONO_IOMAP=all
+export MONO_IOMAP=all
 cd "$out"
 mono Host.exe "$@"

@@ -1,5 +1,4 @@
 Imports C1.C1Excel
-Imports Host
 
 ' Job 6, the analysis (frmDetail.Analyse -> Analyse.StartAnalyse): the dates dialog, the chain stores,
 ' the analysed stores, then the category and supplier workbooks written next to the module.
@@ -63,7 +62,7 @@ Public Class AnalyseTests
                                                      openError = Find(Of TextBox)(f, "txtDetail").Text
                                                      Click(f, "btnOK")
                                                  End Sub)
-        Ui.Run(Sub() ModuleLoader.Invoke("Analyse", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("Analyse", "frmDetail"))
         Return {"_Categ.xls", "_Fourn.xls"}.Select(Function(suffix)
                                                         Dim b As New C1XLBook()
                                                         b.Load(IO.Directory.GetFiles(Folder, "*" & suffix).Single())
@@ -92,8 +91,14 @@ Public Class AnalyseTests
     Public Sub TheAnalysisWritesBothWorkbooks()
         Shop()
         Dim b = RunAnalysis({"Mag A", "Mag B"}, {"Mag B", "Mag C"}, open:=True)
+        ' One sheet per analysed store, named after it.
+        For Each file In Outputs()
+            Using fs = IO.File.OpenRead(file)
+                Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook(fs)
+                Assert.Equal({"Mag B", "Mag C"}, Enumerable.Range(0, wb.NumberOfSheets).Select(Function(i) wb.GetSheetName(i)))
+            End Using
+        Next
         For Each book In b
-            Assert.Equal({"Mag B", "Mag C"}, Enumerable.Range(0, book.Sheets.Count).Select(Function(i) book.Sheets(i).Name))
             Assert.Equal("Mag C", book.Sheets(1)(2, 1).Value)
             ' Chain sales (stores A and B, not C) on every sheet; category 2 and supplier X are the first rows.
             Assert.Equal({3.0, 120.0}, Nums(book.Sheets(1), 8, 6, 8))
@@ -108,6 +113,27 @@ Public Class AnalyseTests
         ' Jean's sales, clients, articles and days.
         Assert.Equal({110.0, 2.0, 6.0, 1.0}, Column(b(0).Sheets(0), 22, 54, 55, 58, 62))
         Assert.Equal({7.0, 7.0, 5.0, 50.0}, Nums(b(0).Sheets(1), 8, 1, 3, 14, 16))
+        ' Store B: chain, stock, sales N, Jean's and Al's shares. Categories 21 and 22 share row 14.
+        Dim c = b(0).Sheets(0)
+        Assert.Equal({4.0, 90.0, 3.0, 20.0, 4.0, 90.0, Math.Round(90 / 110, 4), 0.0}, Nums(c, 14, 6, 8, 1, 3, 14, 16, 22, 23))
+        ' Category 99 has no row of its own: row 44.
+        Assert.Equal({1.0, 50.0, 3.0, 3.0, 1.0, 50.0, 0.0, 1.0}, Nums(c, 44, 6, 8, 1, 3, 14, 16, 22, 23))
+        ' Supplier W sells outside the chain only: store C's other-suppliers row (stock, sales N).
+        Dim w = b(1).Sheets(1)
+        Assert.Equal("Autres ...", w(158, 0).Value)
+        Assert.Equal({7.0, 7.0, 5.0, 50.0}, Nums(w, 158, 1, 3, 14, 16))
+        ' N-1, both books: margin ratio, clients, days, visits, conversion; the supplier rows lie 106 lower.
+        For Each o In {0, 106}
+            Dim s = b(o \ 106).Sheets(0)
+            Assert.Equal({Math.Round(160 / 85, 4), 2.0}, Nums(s, 59 + o, 14, 10))
+            Assert.Equal({4.0, 2.0, 20.0, 0.2}, Column(s, 14, 55 + o, 62 + o, 63 + o, 64 + o))
+            Assert.Equal({2.0, 1.0, 8.0, 0.25}, Column(s, 10, 55 + o, 62 + o, 63 + o, 64 + o))
+            ' Store C sold nothing in N-1: its N-1 cells stay empty.
+            Assert.Equal(2.0, b(o \ 106).Sheets(1)(59 + o, 14).Value)
+            Assert.All({59, 55, 62, 63, 64}, Sub(r) Assert.Null(b(o \ 106).Sheets(1)(r + o, 10).Value))
+        Next
+        Assert.Equal({1.0, 40.0}, Nums(b(0).Sheets(0), 14, 10, 12))
+        Assert.Equal({1.0, 40.0}, Nums(b(1).Sheets(0), 9, 10, 12))
         ' OK to "Voulez-vous ouvrir les fichiers ?": the module opens them.
         Assert.Contains("Process.Start", openError)
     End Sub
@@ -134,23 +160,8 @@ Public Class AnalyseTests
         If confirmed > 1 Then Ui.Answer("frmElemSelect", Sub(f) Pick(f, {"Mag B"}))
         Ui.Answer(If(confirmed = 0, "frmDates", "frmElemSelect"), "btCancel")
         ' An error message would be a dialog left unanswered.
-        Ui.Run(Sub() ModuleLoader.Invoke("Analyse", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("Analyse", "frmDetail"))
         Assert.Empty(Outputs())
-    End Sub
-
-    <Fact>
-    Public Sub SharedAndOtherRowsAddUpTheirCategoriesAndSuppliers()
-        Shop()
-        Dim b = RunAnalysis({"Mag A", "Mag B"}, {"Mag B", "Mag C"})
-        Dim c = b(0).Sheets(0)
-        ' Store B: chain, stock, sales N, Jean's and Al's shares. Categories 21 and 22 share row 14.
-        Assert.Equal({4.0, 90.0, 3.0, 20.0, 4.0, 90.0, Math.Round(90 / 110, 4), 0.0}, Nums(c, 14, 6, 8, 1, 3, 14, 16, 22, 23))
-        ' Category 99 has no row of its own: row 44.
-        Assert.Equal({1.0, 50.0, 3.0, 3.0, 1.0, 50.0, 0.0, 1.0}, Nums(c, 44, 6, 8, 1, 3, 14, 16, 22, 23))
-        ' Supplier W sells outside the chain only: store C's other-suppliers row (stock, sales N).
-        Dim w = b(1).Sheets(1)
-        Assert.Equal("Autres ...", w(158, 0).Value)
-        Assert.Equal({7.0, 7.0, 5.0, 50.0}, Nums(w, 158, 1, 3, 14, 16))
     End Sub
 
     <Fact>
@@ -170,24 +181,5 @@ Public Class AnalyseTests
         ' Stock, chain and sales N: F150 on row 157, F151 and F152 summed on row 158.
         Assert.Equal({1.0, 1.0, 1.0, 850.0, 1.0, 850.0}, Nums(f, 157, 1, 3, 6, 8, 14, 16))
         Assert.Equal({2.0, 2.0, 2.0, 1697.0, 2.0, 1697.0}, Nums(f, 158, 1, 3, 6, 8, 14, 16))
-    End Sub
-
-    <Fact>
-    Public Sub NMinus1FiguresComeFromTheirOwnPeriod()
-        Shop()
-        Dim b = RunAnalysis({"Mag A", "Mag B"}, {"Mag B", "Mag C"})
-        ' Both books: margin ratio, clients, days, visits, conversion; the supplier rows lie 106 lower.
-        For Each o In {0, 106}
-            Dim s = b(o \ 106).Sheets(0)
-            Assert.Equal({Math.Round(160 / 85, 4), 2.0}, Nums(s, 59 + o, 14, 10))
-            Assert.Equal({4.0, 2.0, 20.0, 0.2}, Column(s, 14, 55 + o, 62 + o, 63 + o, 64 + o))
-            Assert.Equal({2.0, 1.0, 8.0, 0.25}, Column(s, 10, 55 + o, 62 + o, 63 + o, 64 + o))
-            ' Store C sold nothing in N-1: its N-1 cells stay empty.
-            Dim c = b(o \ 106).Sheets(1)
-            Assert.Equal(2.0, c(59 + o, 14).Value)
-            Assert.All({59, 55, 62, 63, 64}, Sub(r) Assert.Null(c(r + o, 10).Value))
-        Next
-        Assert.Equal({1.0, 40.0}, Nums(b(0).Sheets(0), 14, 10, 12))
-        Assert.Equal({1.0, 40.0}, Nums(b(1).Sheets(0), 9, 10, 12))
     End Sub
 End Class

@@ -41,7 +41,7 @@ Public Class CadeauTests
         Dim reader As New CardReader()
         If withReader Then reader.Start()
         Using reader
-            Ui.Run(Sub() ModuleLoader.Invoke("SaisieCadeau", "frmCaisse2"))
+            Ui.Run(Sub() Ui.Press("SaisieCadeau", "frmCaisse2"))
         End Using
         Assert.False(File.Exists("c:/slairtag/activation_carte_cadeau.txt"), "activation file left")
     End Sub

@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Xml.Linq
 Imports C1.C1Excel
 Imports C1.Win.C1FlexGrid
-Imports Host
 
 ' Jobs 7-9 (GPS parameters, objectives, workbook) from frmDetail's entries. Stores 1-2, suppliers A-C (11-13); criteria
 ' 1 N, 2 N-1, 3 on order, 4 N+1; categories 2 (sheet row 10) and 12 (row 12); an article's id is its model's id.
@@ -51,7 +50,7 @@ Public Class GpsTests
                                      Find(Of TextBox)(f, "tbMaxFourn").Text = "2"
                                      Click(f, "ButtonOk")
                                  End Sub)
-        Ui.Run(Sub() ModuleLoader.Invoke("ParamGPS", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("ParamGPS", "frmDetail"))
         Dim x = XElement.Load(ConfigFile)
         Assert.Equal({"2", "1", "2", "3", "4", "2"}, {"periodNumber", "critN", "crit2", "crit3", "critNP1", "maxFourn"}.Select(Function(n) x.Element(n).Value))
 
@@ -63,7 +62,7 @@ Public Class GpsTests
                                      Find(Of TextBox)(f, "tbMaxFourn").Text = "9"
                                      f.Close()
                                  End Sub)
-        Ui.Run(Sub() ModuleLoader.Invoke("ParamGPS", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("ParamGPS", "frmDetail"))
         Assert.Equal("Saison N|En commande|True|2", shown)
         Assert.Equal("2", XElement.Load(ConfigFile).Element("maxFourn").Value)
     End Sub
@@ -76,10 +75,10 @@ Public Class GpsTests
                                      Click(f, "ButtonOk")
                                  End Sub)
         Ui.Answer("frmElemSelect", "btCancel")
-        Ui.Run(Sub() ModuleLoader.Invoke("GPS", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("GPS", "frmDetail"))
         Assert.Equal("1", XElement.Load(ConfigFile).Element("critN").Value)
         Ui.Answer("frmElemSelect", "btCancel")
-        Ui.Run(Sub() ModuleLoader.Invoke("ObjGPS", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("ObjGPS", "frmDetail"))
         Assert.Empty(Directory.GetFiles(Folder, "GPS_*.xls"))
     End Sub
 
@@ -103,7 +102,7 @@ Public Class GpsTests
                                    Type(f, 3, 2, "30")
                                    Click(f, "btOK")
                                End Sub)
-        Ui.Run(Sub() ModuleLoader.Invoke("ObjGPS", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("ObjGPS", "frmDetail"))
         Assert.Equal(New Object() {0.4D, 0.4D, 0.25D, 0.65D, 0.725D, "Fourn A", "Fourn B", 5}, seen)
         ' Saved (objective in percent / margin) for that store and month; the other store's are left.
         Dim saved = Function(t, mag, mois, id) Db.Scalar(
@@ -122,7 +121,7 @@ Public Class GpsTests
                                        f.Close()
                                    End Sub)
         Next
-        Ui.Run(Sub() ModuleLoader.Invoke("ObjGPS", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("ObjGPS", "frmDetail"))
         Assert.Equal(New Object() {0.25D, 0.125D, 0.65D, 0.3D}, seen)
     End Sub
 
@@ -209,7 +208,7 @@ Public Class GpsTests
             Ui.Answer("SyvozaMessage", Sub(f) errors.Add(Find(Of TextBox)(f, "txtDetail").Text))
             Ui.Answer("SyvozaMessage", "btnOK")
         Next
-        Ui.Run(Sub() ModuleLoader.Invoke("GPS", "frmDetail"))
+        Ui.Run(Sub() Ui.Press("GPS", "frmDetail"))
         Assert.True(stores.All(Function(s) Directory.GetFiles(Folder, "GPS_" & s & "_*.xls").Length = 1), String.Join(vbLf, errors))
     End Sub
 
@@ -266,7 +265,7 @@ Public Class GpsTests
     Private Shared Sub Cells(sheet As XLSheet, ParamArray cells As Double()())
         For Each x In cells
             Dim v = sheet(CInt(x(0)), CInt(x(1))).Value
-            Assert.True(v IsNot Nothing AndAlso Math.Abs(CDbl(v) - x(2)) < 0.005, $"{sheet.Name} ({x(0)},{x(1)}): expected {x(2)}, got {If(v, "nothing")}")
+            Assert.True(v IsNot Nothing AndAlso Math.Abs(CDbl(v) - x(2)) < 0.005, $"({x(0)},{x(1)}): expected {x(2)}, got {If(v, "nothing")}")
         Next
     End Sub
 End Class

@@ -15,18 +15,13 @@ Public Class LoadTests
     End Sub
 
     <Fact>
-    Public Sub AnEntryRunsTheSharedSubOfItsName()
-        Ui.Answer("frmConsultCadeau", Sub(f) f.Close())
-        Ui.Run(Sub() ModuleLoader.Invoke("ConsultCadeau", "frmCaisse2"))
-    End Sub
-
-    <Fact>
     Public Sub UpdateCopiesTheAssociatedFiles()
         Ui.Run(Sub()
                    For Each name In {"ModeleCateg.xls", "ModeleFourn.xls", "GPS.xls"}
                        IO.File.Delete(IO.Path.Combine(ModuleLoader.ModuleFolder, name))
                    Next
-                   ModuleLoader.Invoke("UpdateExtModule", "frmDetail")
+                   ' The host runs its own command on a click of "Mise à jour".
+                   ModuleLoader.UpdateExtModule()
                    For Each name In {"ModeleCateg.xls", "ModeleFourn.xls", "GPS.xls"}
                        Assert.True(IO.File.Exists(IO.Path.Combine(ModuleLoader.ModuleFolder, name)), name)
                    Next

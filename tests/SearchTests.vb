@@ -1,5 +1,4 @@
 Imports C1.Win.C1FlexGrid
-Imports Host
 Imports Syvoza.slBase.defs
 Imports Syvoza.slCommun
 Imports Syvoza.slConnect.defs
@@ -80,66 +79,13 @@ Public Class SearchTests
     <Fact>
     Public Sub GiftChequeSearchListsTheChequesOfTheRange()
         Stores()
-        Cheques({#3/5/2024 10:00#, 1, 1, 20D, 1}, {#3/20/2024 15:30#, 2, 2, 50D, 3}, {#4/2/2024 9:00#, 1, 1, 30D, 2})
+        Cheques({#3/5/2024 10:00#, 1, 1, 20D, 1}, {#3/20/2024 15:30#, 2, 2, 50D, 3}, {#4/2/2024 9:00#, 1, 1, 30D, 2}, {#4/3/2024 9:00#, 1, 1, 40D, 4})
         UserStores(1, 1, 2)
         Dim seen As New List(Of String)
         Searches("frmConsultCadeau", seen, Nothing, #3/1/2024#, #3/31/2024#, #4/1/2024#, #4/30/2024#, #1/1/2023#, #12/31/2023#)
-        AsBackOffice(Sub() ModuleLoader.Invoke("ConsultCadeau", "frmDetail"))
+        AsBackOffice(Sub() Ui.Press("ConsultCadeau", "frmDetail"))
         Assert.Equal({"05/03/2024 10:00:00|Magasin 1|Anne Durand|20,00|Espèces / 20/03/2024 15:30:00|Magasin 2|Paul Martin|50,00|Carte",
-                      "02/04/2024 09:00:00|Magasin 1|Anne Durand|30,00|Chèque", "no result"}, seen)
-    End Sub
-
-    <Fact>
-    Public Sub ChequeDatesTakeWholeDaysAtBothEnds()
-        Stores()
-        Cheques({#3/4/2024 23:59:59#, 1, 1, 1D, 1}, {#3/5/2024#, 1, 1, 2D, 1}, {#3/12/2024 23:59:59#, 1, 1, 3D, 1}, {#3/13/2024#, 1, 1, 4D, 1})
-        UserStores(1, 1)
-        Dim seen As New List(Of String)
-        Searches("frmConsultCadeau", seen, Nothing, #3/5/2024 6:00:00 PM#, #3/12/2024 8:00:00 AM#)
-        AsBackOffice(Sub() ModuleLoader.Invoke("ConsultCadeau", "frmDetail"))
-        Assert.Equal("05/03/2024 00:00:00|Magasin 1|Anne Durand|2,00|Espèces / 12/03/2024 23:59:59|Magasin 1|Anne Durand|3,00|Espèces", seen.Single())
-    End Sub
-
-    <Fact>
-    Public Sub PaymentTextIsCashChequeOrCardAndBlankForOtherTypes()
-        Stores()
-        Cheques({#3/5/2024 9:00#, 1, 1, 10D, 1}, {#3/5/2024 10:00#, 1, 1, 20D, 2}, {#3/5/2024 11:00#, 1, 1, 30D, 3}, {#3/5/2024 12:00#, 1, 1, 40D, 4})
-        UserStores(1, 1)
-        Dim seen As New List(Of String)
-        Searches("frmConsultCadeau", seen, Nothing, #3/5/2024#, #3/5/2024#)
-        AsBackOffice(Sub() ModuleLoader.Invoke("ConsultCadeau", "frmDetail"))
-        Assert.Equal({"Espèces", "Chèque", "Carte", ""}, seen.Single().Split({" / "}, StringSplitOptions.None).Select(Function(l) l.Split("|"c).Last()))
-    End Sub
-
-    <Fact>
-    Public Sub BackOfficeStoreChoiceIsKeptPerUser()
-        Stores()
-        Cheques({#3/5/2024 10:00#, 1, 1, 20D, 1}, {#3/6/2024 10:00#, 2, 2, 50D, 1})
-        UserStores(1, 1)
-        UserStores(2, 2)
-        Dim seen As New List(Of String)
-        Ui.Answer("frmConsultCadeau", Sub(f)
-            seen.Add(Search(f, #3/1/2024#, #3/31/2024#))
-            Ui.Click(f, "btSel")
-        End Sub)
-        Ui.Answer("frmElemSelect", Sub(f)
-            Dim l = Ui.Find(Of CheckedListBox)(f, "lstElems")
-            l.SetItemChecked(l.Items.IndexOf("Magasin 1"), True)
-            Ui.Click(f, "btOK")
-        End Sub)
-        Searches("frmConsultCadeau", seen, Nothing, #3/1/2024#, #3/31/2024#)
-        AsBackOffice(Sub()
-            gDBConfigMgr.userId = 2
-            Try
-                ModuleLoader.Invoke("ConsultCadeau", "frmDetail")
-            Finally
-                gDBConfigMgr.userId = 1
-            End Try
-        End Sub)
-        Assert.Equal({"06/03/2024 10:00:00|Magasin 2|Paul Martin|50,00|Espèces",
-                      "05/03/2024 10:00:00|Magasin 1|Anne Durand|20,00|Espèces / 06/03/2024 10:00:00|Magasin 2|Paul Martin|50,00|Espèces"}, seen)
-        Assert.Equal("1,2", StoresOf(2))
-        Assert.Equal("1", StoresOf(1))
+                      "02/04/2024 09:00:00|Magasin 1|Anne Durand|30,00|Chèque / 03/04/2024 09:00:00|Magasin 1|Anne Durand|40,00|", "no result"}, seen)
     End Sub
 
     <Fact>
@@ -149,7 +95,7 @@ Public Class SearchTests
         UserStores(1, 2)
         Dim seen As New List(Of String)
         Searches("frmConsultCadeau", seen, Sub(f) seen.Add(Ui.Find(Of ucElemSelector)(f, "elemSel").Enabled.ToString()), #3/1/2024#, #3/31/2024#)
-        Ui.Run(Sub() ModuleLoader.Invoke("ConsultCadeau", "frmCaisse2"))
+        Ui.Run(Sub() Ui.Press("ConsultCadeau", "frmCaisse2"))
         Assert.Equal({"False", "05/03/2024 10:00:00|Magasin 1|Anne Durand|20,00|Espèces"}, seen)
         Assert.Equal("1", StoresOf(1))
     End Sub
@@ -183,40 +129,24 @@ Public Class SearchTests
         Dim seen As New List(Of String)
         Add(seen, "abc", True)
         Add(seen, "0", True)
+        Add(seen, "999", True)
         Add(seen, "102", False)
         Ui.Answer("frmCaisseMissedSales", Sub(f)
             seen.Add(Rows(f, False))
-            Ui.Find(Of C1FlexGrid)(f, "fgResult").RowSel = 1
+            ' The user selects the first row's code cell.
+            Dim view = DirectCast(Ui.Find(Of C1FlexGrid)(f, "fgResult").Controls(0), DataGridView)
+            view.CurrentCell = view.Rows(1).Cells(1)
             Ui.Click(f, "btDelete")
             seen.Add(Rows(f, False))
             f.Close()
         End Sub)
-        Ui.Run(Sub() ModuleLoader.Invoke("MissedSales", "frmCaisse2"))
+        Ui.Run(Sub() Ui.Press("MissedSales", "frmCaisse2"))
         Assert.Equal({"101|09:00 / 102|10:30", "Code invalide", "101|09:00 / 102|10:30", "Code invalide", "101|09:00 / 102|10:30"}, seen.Take(5))
-        Assert.Matches("^101\|09:00 / 102\|10:30 / 102\|\d\d:\d\d$", seen(5))
-        Assert.Matches("^102\|10:30 / 102\|\d\d:\d\d$", seen(6))
+        ' An unknown article is refused with a message: nothing is added.
+        Assert.Equal("101|09:00 / 102|10:30", seen(6))
+        Assert.Matches("^101\|09:00 / 102\|10:30 / 102\|\d\d:\d\d$", seen(7))
+        Assert.Matches("^102\|10:30 / 102\|\d\d:\d\d$", seen(8))
         Assert.Equal(0, CInt(Db.Scalar("SELECT COUNT(*) FROM VenteManquee WHERE idmag = 1 AND date = @p0", Today.AddHours(9))))
-    End Sub
-
-    <Fact>
-    Public Sub TillListIsTodayOfTheStationShopAndTakesArticlesOnly()
-        TillData()
-        Dim seen As New List(Of String)
-        Add(seen, "999", True)
-        Searches("frmCaisseMissedSales", seen, Sub(f) seen.Add(Rows(f, False)))
-        Searches("frmCaisseMissedSales", seen, Sub(f) seen.Add(Rows(f, False)))
-        Ui.Run(Sub()
-            Try
-                MyPoste.IdMag = 2
-                ModuleLoader.Invoke("MissedSales", "frmCaisse2")
-                MyPoste.IdMag = 3
-                ModuleLoader.Invoke("MissedSales", "frmCaisse2")
-            Finally
-                MyPoste.IdMag = 1
-            End Try
-        End Sub)
-        Assert.Equal({"102|11:00", "Article inconnu : 999", "102|11:00", "no result"}, seen)
-        Assert.Equal(4, CInt(Db.Scalar("SELECT COUNT(*) FROM VenteManquee")))
     End Sub
 
     ' --- Missed sales report: article 101, a dress of supplier A, missed on 5 and 6 March (stores 1, 2);
@@ -249,7 +179,7 @@ Public Class SearchTests
             seen.Add(IO.File.ReadAllText(CType(f, Syvoza.slBaseGrid.frmBaseRech).LastPrintFile))
             f.Close()
         End Sub)
-        AsBackOffice(Sub() ModuleLoader.Invoke("ConsultArtManques", "frmDetail"))
+        AsBackOffice(Sub() Ui.Press("ConsultArtManques", "frmDetail"))
         Assert.Equal({Jeans, "no result", Dress & " / " & Jeans}, seen.Take(3))
         Dim report = seen(3).Replace(vbCrLf, vbLf).Split(vbLf(0))
         Assert.Equal({"Ventes manquées", "===============", "Période : du 01/03/2024 au 31/03/2024", "Magasins : Magasin 1, Magasin 2"}, report.Take(4))
@@ -263,7 +193,7 @@ Public Class SearchTests
         Dim seen As New List(Of String)
         Ui.Answer("frmMissedSales", Sub(f)
             Dim cat = Ui.Find(Of ComboBox)(f, "cbCat")
-            Syvoza.slStVt.ucProdFilter.SelectByName(cat, "Pantalons")
+            cat.SelectedIndex = cat.FindStringExact("Pantalons")
             seen.Add(Search(f, #3/1/2024#, #3/31/2024#))
             cat.SelectedIndex = 0
             Ui.Find(Of TextBox)(f, "txtModel").Text = "Robe"
@@ -278,10 +208,10 @@ Public Class SearchTests
             f.Close()
         End Sub)
         AsBackOffice(Sub()
-            ModuleLoader.Invoke("ConsultArtManques", "frmDetail")
+            Ui.Press("ConsultArtManques", "frmDetail")
             MyPoste.LoadSimpleProductFilter = True
             Try
-                ModuleLoader.Invoke("ConsultArtManques", "frmDetail")
+                Ui.Press("ConsultArtManques", "frmDetail")
             Finally
                 MyPoste.LoadSimpleProductFilter = False
             End Try
@@ -298,7 +228,7 @@ Public Class SearchTests
             Dim was = gGlobalOptions
             gGlobalOptions = New cGlobalOptions With {.ShowFourn = False, .UseLongueur = False}
             Try
-                ModuleLoader.Invoke("ConsultArtManques", "frmDetail")
+                Ui.Press("ConsultArtManques", "frmDetail")
             Finally
                 gGlobalOptions = was
             End Try

@@ -66,6 +66,11 @@ Public Module Ui
         Assert.Equal(0, left)
     End Sub
 
+    ''' <summary>Runs the module entry of that action and owner class, as the host's button does.</summary>
+    Public Sub Press(action As String, owner As String)
+        Host.ModuleLoader.Invoke(Host.ModuleLoader.LoadEntries().First(Function(e) e.Dest.Action = action AndAlso e.Owner.Name = owner))
+    End Sub
+
     ''' <summary>When the form of that name is shown (after the earlier answers), act on it.</summary>
     Public Sub Answer(formName As String, act As Action(Of Form))
         answers.Enqueue(New KeyValuePair(Of String, Action(Of Form))(formName, act))

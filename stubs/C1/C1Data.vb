@@ -21,23 +21,17 @@ Imports System.Reflection
 Namespace C1.Data
 
     Public Class FilterCondition
-        Public Property DataSet As C1DataSet
         Public Property TableName As String
         Public Property Condition As String
 
         Public Sub New(ByVal dataSet As C1DataSet, ByVal tableName As String, ByVal condition As String)
-            Me.DataSet = dataSet : Me.TableName = tableName : Me.Condition = condition
+            Me.TableName = tableName : Me.Condition = condition
         End Sub
     End Class
 
     Public Class FillEventArgs
         Inherits EventArgs
         Public ReadOnly Property Filter As New List(Of FilterCondition)
-        Public ReadOnly Property TableName As String
-
-        Public Sub New(ByVal tableName As String)
-            Me.TableName = tableName
-        End Sub
     End Class
 
     Public Class C1DataSet
@@ -79,7 +73,7 @@ Namespace C1.Data
         ''' <summary>Reads the rows of one table or table view, with the conditions given by BeforeFill.</summary>
         Public Sub Fill(ByVal tableViewName As String)
             Dim sql As String = CStr(Schema("GetDefinition", DataSetDef, tableViewName))
-            Dim e As New FillEventArgs(tableViewName)
+            Dim e As New FillEventArgs()
             RaiseEvent BeforeFill(Me, e)
             Dim conds = e.Filter.Where(Function(f) String.IsNullOrEmpty(f.TableName) OrElse String.Equals(f.TableName, tableViewName, StringComparison.OrdinalIgnoreCase)) _
                                 .Select(Function(f) "(" & f.Condition & ")").ToList()

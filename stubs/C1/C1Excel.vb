@@ -57,22 +57,9 @@ Namespace C1.C1Excel
             Me.book = book
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return book.Placed.Count
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(ByVal index As Integer) As XLSheet
             Get
                 Return New XLSheet(book, book.Placed()(index))
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal name As String) As XLSheet
-            Get
-                Dim s As ISheet = book.Placed.Find(Function(x) String.Equals(x.SheetName, name, StringComparison.OrdinalIgnoreCase))
-                Return If(s Is Nothing, Nothing, New XLSheet(book, s))
             End Get
         End Property
 
@@ -94,10 +81,7 @@ Namespace C1.C1Excel
             Me.sh = sh
         End Sub
 
-        Public Property Name As String
-            Get
-                Return sh.SheetName
-            End Get
+        Public WriteOnly Property Name As String
             Set(ByVal value As String)
                 ' Excel limits sheet names to 31 characters.
                 If value.Length > 31 Then value = value.Substring(0, 31)

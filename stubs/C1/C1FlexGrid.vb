@@ -7,24 +7,13 @@ Namespace C1.Win.C1FlexGrid
 
     Public Enum AllowMergingEnum
         None = 0
-        Free = 1
-        RestrictRows = 2
-        RestrictCols = 3
-        RestrictAll = 4
         FixedOnly = 5
-        Spill = 6
-        Nodes = 7
     End Enum
     Public Enum AllowDraggingEnum
         None = 0
-        Columns = 1
-        Rows = 2
-        Both = 3
     End Enum
     Public Enum AllowSortingEnum
         None = 0
-        SingleColumn = 1
-        MultiColumn = 2
     End Enum
     Public Enum AggregateEnum
         None = 0
@@ -32,22 +21,10 @@ Namespace C1.Win.C1FlexGrid
     End Enum
     <Flags> Public Enum TreeStyleFlags
         None = 0
-        Lines = 1
-        Symbols = 2
     End Enum
     Public Enum TextAlignEnum
-        LeftTop = 0
-        LeftCenter = 1
-        LeftBottom = 2
-        CenterTop = 3
         CenterCenter = 4
-        CenterBottom = 5
-        RightTop = 6
-        RightCenter = 7
-        RightBottom = 8
-        GeneralTop = 9
         GeneralCenter = 10
-        GeneralBottom = 11
     End Enum
 
     Public Class RowColEventArgs
@@ -96,7 +73,6 @@ Namespace C1.Win.C1FlexGrid
     End Class
 
     Public Class RowCollection
-        Implements IEnumerable
         Private ReadOnly grid As C1FlexGrid
         Friend ReadOnly list As New List(Of Row)
         Private _fixed As Integer = 1
@@ -149,10 +125,6 @@ Namespace C1.Win.C1FlexGrid
             list.RemoveAt(index)
             grid.ViewRemoveRow(index)
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.GetEnumerator()
-        End Function
     End Class
 
     Public Class Column
@@ -161,8 +133,6 @@ Namespace C1.Win.C1FlexGrid
         Private _format As String
         Public Property DataType As Type
         Public Property Name As String
-        Public Property AllowEditing As Boolean = True
-        Public Property TextAlign As TextAlignEnum = TextAlignEnum.GeneralCenter
 
         Public ReadOnly Property Index As Integer
             Get
@@ -200,19 +170,9 @@ Namespace C1.Win.C1FlexGrid
                 grid.view.Columns(Index).Visible = value
             End Set
         End Property
-
-        Public Property Width As Integer
-            Get
-                Return grid.view.Columns(Index).Width
-            End Get
-            Set(ByVal value As Integer)
-                If value > 0 Then grid.view.Columns(Index).Width = value
-            End Set
-        End Property
     End Class
 
     Public Class ColumnCollection
-        Implements IEnumerable
         Private ReadOnly grid As C1FlexGrid
         Friend ReadOnly list As New List(Of Column)
         Public Property Fixed As Integer
@@ -243,21 +203,11 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal name As String) As Column
-            Get
-                Return list.Find(Function(c) c.Name = name)
-            End Get
-        End Property
-
         Public Function Add() As Column
             Dim c As New Column With {.grid = grid}
             list.Add(c)
             grid.ViewAddCol()
             Return c
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.GetEnumerator()
         End Function
     End Class
 
@@ -357,10 +307,7 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         ''' <summary>"count,fixed,..." as the designer writes it: sets the column count and fixed columns.</summary>
-        Public Property ColumnInfo As String
-            Get
-                Return _cols.Count & "," & _cols.Fixed & ",0,0,0,95,Columns:"
-            End Get
+        Public WriteOnly Property ColumnInfo As String
             Set(ByVal value As String)
                 Dim p() As String = value.Split(","c)
                 _cols.Count = CInt(p(0))
@@ -369,16 +316,10 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         ''' <summary>The selected row, -1 when none.</summary>
-        Public Property RowSel As Integer
+        Public ReadOnly Property RowSel As Integer
             Get
                 Return If(view.CurrentCell Is Nothing, -1, view.CurrentCell.RowIndex)
             End Get
-            Set(ByVal value As Integer)
-                Dim c As Integer = Math.Max(0, If(view.CurrentCell Is Nothing, 0, view.CurrentCell.ColumnIndex))
-                Dim first = _cols.list.FindIndex(Function(x) x.Visible)
-                If Not _cols(c).Visible Then c = first
-                view.CurrentCell = If(value < 0 OrElse c < 0, Nothing, view.Rows(value).Cells(c))
-            End Set
         End Property
 
         Public Function GetCellRange(ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer) As CellRange
@@ -519,7 +460,7 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Private Sub View_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs)
-            If Not _allowEditing OrElse Not _cols(e.ColumnIndex).AllowEditing OrElse e.RowIndex < _rows.Fixed OrElse _rows(e.RowIndex).IsNode Then e.Cancel = True
+            If Not _allowEditing OrElse e.RowIndex < _rows.Fixed OrElse _rows(e.RowIndex).IsNode Then e.Cancel = True
         End Sub
 
         ''' <summary>Takes the typed text back into the cell value (as the column's DataType; a "%" format

@@ -1,7 +1,7 @@
 ' Stand-in for the host program's module loader: loads extZalriNo.dll from the module folder by
 ' reflection, collects the ribbon entries of frmCaisse2.AddMenuItems and frmDetail.AddMenuItems, runs
-' an entry (the Shared Sub named by it, or the host's own UpdateExtModule) and deploys the module's
-' associated files.
+' an entry (the Shared Sub named by it) and deploys the module's associated files (the host's own
+' UpdateExtModule).
 Imports System.Reflection
 Imports Syvoza.slBase.extDefs
 
@@ -40,23 +40,13 @@ Public Class ModuleLoader
         Return result
     End Function
 
-    ''' <summary>Runs an entry: UpdateExtModule here, else the owner's Shared Sub of that name.</summary>
+    ''' <summary>Runs an entry: the owner's Shared Sub of that name.</summary>
     Public Shared Sub Invoke(entry As ModuleEntry)
-        If entry.Dest.IsSeparator Then Return
-        If entry.Dest.Action = UpdateCommand Then
-            UpdateExtModule()
-            Return
-        End If
         Try
             entry.Owner.GetMethod(entry.Dest.Action, BindingFlags.Public Or BindingFlags.Static).Invoke(Nothing, Nothing)
         Catch ex As TargetInvocationException When ex.InnerException IsNot Nothing
             Throw ex.InnerException
         End Try
-    End Sub
-
-    ''' <summary>Runs the first entry with that action (and owner class name, when given).</summary>
-    Public Shared Sub Invoke(action As String, Optional ownerName As String = Nothing)
-        Invoke(LoadEntries().First(Function(e) e.Dest.Action = action AndAlso (ownerName Is Nothing OrElse e.Owner.Name = ownerName)))
     End Sub
 
     ''' <summary>Copies each of frmDetail.AddModuleAssociatedFiles' files from SourceFolder to the

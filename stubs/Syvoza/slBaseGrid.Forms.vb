@@ -39,8 +39,6 @@ Namespace Syvoza.slBaseGrid
         ''' <summary>Access level the form needs (every station user holds Read).</summary>
         Public Property RequiredAccess As UserAccess = UserAccess.Read
         Public Property LastPrintFile As String
-        ''' <summary>Rows found by the last search (lblNoResult shows when 0).</summary>
-        Public Property LastResultCount As Integer
 
         Public Sub New()
             szDialog = New C1.Win.C1Sizer.C1Sizer With {.Name = "szDialog", .Dock = DockStyle.Fill, .Size = New Size(652, 426)}
@@ -119,7 +117,6 @@ Namespace Syvoza.slBaseGrid
             EnsureInit()
             If Not PreProcessSearch() Then Return
             Dim n As Integer = FillGrid()
-            LastResultCount = n
             If hasTotalRow AndAlso n > 0 Then AddTotalRow()
             lblNoResult.Visible = (n = 0)
             pbSearch.Visible = False

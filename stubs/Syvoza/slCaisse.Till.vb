@@ -93,31 +93,28 @@ Namespace Syvoza.slCaisse
             CancelButton = AddButton(Me, "btnCancel", "Annuler", DialogResult.Cancel, 0)
         End Sub
 
-        ''' <summary>refund: the dialog asks for the refund type instead of the payment type.</summary>
+        ''' <summary>The payment type dialog (refund: False).</summary>
         Public Overloads Function ShowDialog(refund As Boolean) As DialogResult
-            Text = If(refund, "Mode de remboursement", "Mode de règlement")
             Return ShowDialog()
         End Function
     End Class
 
     Public Class frmVente
-        ''' <summary>Waits (up to timeoutMs) until the file exists and can be opened for reading.</summary>
-        Public Shared Function WaitForFile(path As String, Optional timeoutMs As Integer = 10000) As Boolean
-            Dim sw As Stopwatch = Stopwatch.StartNew()
+        ''' <summary>Waits until the file exists and can be opened for reading.</summary>
+        Public Shared Sub WaitForFile(path As String)
             Do
                 If File.Exists(path) Then
                     Try
                         Using New FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read)
                         End Using
-                        Return True
+                        Return
                     Catch ex As IOException
                     End Try
                 End If
-                If sw.ElapsedMilliseconds > timeoutMs Then Return False
                 Application.DoEvents()
                 Threading.Thread.Sleep(50)
             Loop
-        End Function
+        End Sub
     End Class
 
 End Namespace

@@ -49,9 +49,7 @@ Namespace Syvoza.slCommun
     End Module
 
     Public Enum UserAccess
-        None = 0
         Read = 1
-        Write = 2
     End Enum
 
     Public Class cGlobalOptions
@@ -341,12 +339,6 @@ Namespace Syvoza.slCommun
             Controls.Add(txtSel) : Controls.Add(btSel)
             AddHandler btSel.Click, AddressOf SelClick
         End Sub
-
-        Public ReadOnly Property Selection As List(Of Integer)
-            Get
-                Return mSel
-            End Get
-        End Property
 
         ''' <summary>Names of the chosen stores, comma separated.</summary>
         Public ReadOnly Property SelectionText As String

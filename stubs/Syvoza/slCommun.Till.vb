@@ -71,11 +71,10 @@ Namespace Syvoza.slCommun
             Return If(text.Length >= Width, text, Space((Width - text.Length) \ 2) & text)
         End Function
 
-        ''' <summary>Shop name, date and time; duplicata marks a copy.</summary>
+        ''' <summary>Shop name, date and time (duplicata: False).</summary>
         Public Sub PrintHeader(dateText As String, timeText As String, duplicata As Boolean)
             Out(Center(MyPoste.MagName))
             Out(dateText & Space(Math.Max(1, Width - dateText.Length - timeText.Length)) & timeText)
-            If duplicata Then Out(Center("DUPLICATA"))
             Out(New String("-"c, Width))
         End Sub
 
@@ -97,7 +96,6 @@ Namespace Syvoza.slCommun
         Public Sub PrintFooter(duplicata As Boolean)
             Out(New String("-"c, Width))
             Out(Center("Merci de votre visite"))
-            If duplicata Then Out(Center("DUPLICATA"))
         End Sub
 
         ''' <summary>Cuts the ticket: the file is complete and closed.</summary>
@@ -113,15 +111,15 @@ Namespace Syvoza.slCommun
     End Class
 
     Partial Public Module Utils
-        ''' <summary>Label of a payment type; abrege gives the short form.</summary>
+        ''' <summary>Label of a payment type (abrege: False).</summary>
         Public Function GetTypeReglStr(t As TypeRegl, abrege As Boolean) As String
             Select Case t
-                Case TypeRegl.Espece : Return If(abrege, "ESP", "Espèces")
-                Case TypeRegl.Cheque : Return If(abrege, "CHQ", "Chèque")
-                Case TypeRegl.CarteCredit : Return If(abrege, "CB", "Carte")
-                Case TypeRegl.Avoir : Return If(abrege, "AV", "Avoir")
-                Case TypeRegl.BonAchat : Return If(abrege, "BA", "Bon d'achat")
-                Case TypeRegl.Virement : Return If(abrege, "VIR", "Virement")
+                Case TypeRegl.Espece : Return "Espèces"
+                Case TypeRegl.Cheque : Return "Chèque"
+                Case TypeRegl.CarteCredit : Return "Carte"
+                Case TypeRegl.Avoir : Return "Avoir"
+                Case TypeRegl.BonAchat : Return "Bon d'achat"
+                Case TypeRegl.Virement : Return "Virement"
             End Select
             Return t.ToString()
         End Function

@@ -6,49 +6,29 @@ Imports Syvoza.slCommun
 
 Namespace Syvoza.slStVt
 
-    ''' <summary>The filter as the designer places it: an article code box (AllowBarCode) and a fixed
-    ''' supplier (idFourn, -1 for any). ucProdFilter / ucProdFilterQuick are built from it.</summary>
+    ''' <summary>The filter as the designer places it (no article code box: AllowBarCode False; any
+    ''' supplier: idFourn -1). ucProdFilter / ucProdFilterQuick are built from it.</summary>
     Public Class ucBaseProdFilter
         Inherits UserControl
 
-        Public ReadOnly txtCode As New TextBox With {.Name = "txtCode", .MaxLength = 13, .Visible = False}
-        Private mAllowBarCode As Boolean
-
-        ''' <summary>A code of 0 is a valid article code.</summary>
+        Public Property AllowBarCode As Boolean
         Public Property AllowZeroBarCode As Boolean
-        ''' <summary>Only this supplier's products (-1: any supplier).</summary>
         Public Property idFourn As Integer = -1
 
         Public Sub New()
             Size = New Size(509, 98)
-            AddRow(Me, "Code article", txtCode, 0, 3)
         End Sub
 
-        ''' <summary>Built in the place of a designer's filter, with its place and settings.</summary>
+        ''' <summary>Built in the place of a designer's filter, with its place.</summary>
         Public Sub New(src As ucBaseProdFilter)
             Me.New()
             Name = src.Name : Location = src.Location : Size = src.Size : TabIndex = src.TabIndex
             Anchor = src.Anchor : Dock = src.Dock
-            AllowBarCode = src.AllowBarCode : AllowZeroBarCode = src.AllowZeroBarCode : idFourn = src.idFourn
         End Sub
-
-        ''' <summary>The article code box is shown.</summary>
-        Public Property AllowBarCode As Boolean
-            Get
-                Return mAllowBarCode
-            End Get
-            Set(value As Boolean)
-                mAllowBarCode = value
-                txtCode.Visible = value
-                For Each c As Control In Controls
-                    If c.Tag Is txtCode Then c.Visible = value
-                Next
-            End Set
-        End Property
 
         ''' <summary>Adds a label and its control in row (0-3) and column (0-1) of the filter.</summary>
         Protected Shared Sub AddRow(owner As Control, caption As String, c As Control, col As Integer, row As Integer)
-            Dim l As New Label With {.Text = caption, .Location = New Point(col * 255, row * 24 + 4), .Size = New Size(85, 15), .Tag = c}
+            Dim l As New Label With {.Text = caption, .Location = New Point(col * 255, row * 24 + 4), .Size = New Size(85, 15)}
             l.Visible = c.Visible
             c.Location = New Point(col * 255 + 88, row * 24 + 1)
             c.Width = 160
@@ -64,9 +44,6 @@ Namespace Syvoza.slStVt
         Public ReadOnly Property Filter As String
             Get
                 Dim conds As New List(Of String)
-                Dim code As Long
-                If AllowBarCode AndAlso Long.TryParse(txtCode.Text.Trim(), code) AndAlso (code <> 0 OrElse AllowZeroBarCode) Then conds.Add("idArt = " & code)
-                If idFourn <> -1 Then conds.Add("idFourn = " & idFourn)
                 AddConditions(conds)
                 Return String.Join(" AND ", conds)
             End Get
@@ -123,11 +100,6 @@ Namespace Syvoza.slStVt
                 cb.Items.Add(New Entry With {.id = CInt(r("id")), .nom = CStr(r("nom"))})
             Next
             cb.SelectedIndex = 0
-        End Sub
-
-        ''' <summary>Chooses the entry of a list by its name (tests and callers).</summary>
-        Public Shared Sub SelectByName(cb As ComboBox, nom As String)
-            cb.SelectedIndex = cb.Items.Cast(Of Object).ToList().FindIndex(Function(o) o.ToString() = nom)
         End Sub
 
         Protected Overrides Sub OnLoad(e As EventArgs)

@@ -37,7 +37,6 @@ Namespace Syvoza.slTools
         Public Function IconImage(icon As MessageBoxIcon) As Image
             Select Case icon
                 Case MessageBoxIcon.Error : Return SystemIcons.Error.ToBitmap()
-                Case MessageBoxIcon.Warning : Return SystemIcons.Warning.ToBitmap()
                 Case MessageBoxIcon.Question : Return SystemIcons.Question.ToBitmap()
                 Case MessageBoxIcon.Information : Return SystemIcons.Information.ToBitmap()
             End Select
@@ -48,7 +47,6 @@ Namespace Syvoza.slTools
     Public Enum SyvozaMessageBoxButtons
         OK
         OKCancel
-        YesNo
     End Enum
 
     ''' <summary>Modal message: a text, an optional detail (scrollable) and the chosen buttons.</summary>
@@ -80,9 +78,6 @@ Namespace Syvoza.slTools
                     Case SyvozaMessageBoxButtons.OKCancel
                         f.CancelButton = AddButton(f, "btnCancel", "Annuler", DialogResult.Cancel, 0)
                         f.AcceptButton = AddButton(f, "btnOK", "OK", DialogResult.OK, 1)
-                    Case SyvozaMessageBoxButtons.YesNo
-                        f.CancelButton = AddButton(f, "btnNo", "Non", DialogResult.No, 0)
-                        f.AcceptButton = AddButton(f, "btnYes", "Oui", DialogResult.Yes, 1)
                     Case Else
                         Dim ok As Button = AddButton(f, "btnOK", "OK", DialogResult.OK, 0)
                         f.AcceptButton = ok : f.CancelButton = ok
@@ -100,8 +95,6 @@ Namespace Syvoza.slTools
         Public Enum StatusImageEnum
             None
             Info
-            Warning
-            [Error]
         End Enum
 
         Private ReadOnly lbl As Label
@@ -124,17 +117,9 @@ Namespace Syvoza.slTools
             End Get
             Set(value As StatusImageEnum)
                 mImage = value
-                Dim icon As MessageBoxIcon = If(value = StatusImageEnum.Info, MessageBoxIcon.Information,
-                    If(value = StatusImageEnum.Warning, MessageBoxIcon.Warning, If(value = StatusImageEnum.Error, MessageBoxIcon.Error, MessageBoxIcon.None)))
-                pic.Image = IconImage(icon)
+                pic.Image = IconImage(If(value = StatusImageEnum.Info, MessageBoxIcon.Information, MessageBoxIcon.None))
                 pic.Visible = pic.Image IsNot Nothing
             End Set
-        End Property
-
-        Public ReadOnly Property StatusText As String
-            Get
-                Return lbl.Text
-            End Get
         End Property
 
         ''' <summary>Shows the window (if hidden) with this text and lets it paint.</summary>
