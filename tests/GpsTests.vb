@@ -105,12 +105,12 @@ Public Class GpsTests
         Ui.Run(Sub() Ui.Press("ObjGPS", "frmDetail"))
         Assert.Equal(New Object() {0.4D, 0.4D, 0.25D, 0.65D, 0.725D, "Fourn A", "Fourn B", 5}, seen)
         ' Saved (objective in percent / margin) for that store and month; the other store's are left.
-        Dim saved = Function(t, mag, mois, id) Db.Scalar(
-            "SELECT CAST(obj AS VARCHAR(20)) + '/' + ISNULL(CAST(marge AS VARCHAR(20)), '-') FROM BRARERA_GPS" & t &
-            " WHERE idMag = @p0 AND mois = @p1 AND " & If(t = "Categ", "idCat", "idFourn") & " = @p2", mag, mois, id)
-        Assert.Equal(New Object() {"25.00/1200.00", "40.00/300.00", "12.50/-", "60.00/1000.00", "99.00/9.00", "30.00/-"},
+        Dim saved = Function(t, mag, mois, id) {"obj", "marge"}.Select(Function(c) Db.Scalar(
+            "SELECT " & c & " FROM BRARERA_GPS" & t &
+            " WHERE idMag = @p0 AND mois = @p1 AND " & If(t = "Categ", "idCat", "idFourn") & " = @p2", mag, mois, id))
+        Assert.Equal(New Object() {25D, 1200D, 40D, 300D, 12.5D, DBNull.Value, 60D, 1000D, 99D, 9D, 30D, DBNull.Value},
                      {saved("Categ", 1, feb, 2), saved("Categ", 1, feb, 12), saved("Categ", 1, mar, 31),
-                      saved("Categ", 1, mar, 2), saved("Categ", 2, feb, 2), saved("Fourn", 1, feb, 11)})
+                      saved("Categ", 1, mar, 2), saved("Categ", 2, feb, 2), saved("Fourn", 1, feb, 11)}.SelectMany(Function(v) v))
 
         ' Reopened (the store is chosen already): the saved objectives in percent, with their total.
         seen.Clear()

@@ -73,10 +73,9 @@ END $$;", cn)
             Dim io As New Wire With {.S = c.GetStream()}
             Try
                 Do
-                    Dim ty As Byte, st As Byte
-                    Dim msg = io.Read(ty, st)
+                    Dim ty As Byte
+                    Dim msg = io.Read(ty)
                     If msg Is Nothing Then Exit Do
-                    If (st And 8) <> 0 Then s.Reset()
                     s.W = New Buf
                     Try
                         Select Case ty
@@ -84,7 +83,6 @@ END $$;", cn)
                             Case &H10 : s.Login(New Rd With {.D = msg})
                             Case 1 : s.Batch(New Rd With {.D = msg})
                             Case 3 : s.Rpc(New Rd With {.D = msg})
-                            Case &HE : s.Tm(New Rd With {.D = msg})
                             Case 6 : s.Done(&HFD, &H20, 0, 0)
                         End Select
                     Catch ex As Exception When Not TypeOf ex Is IOException
@@ -104,11 +102,11 @@ Public Class Wire
     Public S As Stream
     Private id As Integer
 
-    Public Function Read(ByRef ty As Byte, ByRef st As Byte) As Byte()
+    Public Function Read(ByRef ty As Byte) As Byte()
         Dim ms As New MemoryStream, h(7) As Byte, first = True
         Do
             If Not Fill(h) Then Return Nothing
-            If first Then ty = h(0) : st = h(1) : first = False
+            If first Then ty = h(0) : first = False
             Dim body((CInt(h(2)) << 8 Or h(3)) - 9) As Byte
             If Not Fill(body) Then Return Nothing
             ms.Write(body, 0, body.Length)

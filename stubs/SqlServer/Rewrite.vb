@@ -1,7 +1,7 @@
 ' Stand-in for Microsoft SQL Server: turns the T-SQL that the module, its host and LINQ to SQL send
-' into PostgreSQL: [names], dbo., TOP (n), CONVERT, CAST types, DATEPART, ISNULL, SCOPE_IDENTITY,
-' GETDATE, LIKE (case-insensitive), CREATE TABLE types and IDENTITY. String "+" and int results of COUNT/SUM are done by the
-' operator and aggregates that Program.Setup creates; "@name" parameters are left to Npgsql.
+' into PostgreSQL: [names], dbo., TOP (n), CONVERT, DATEPART, LIKE (case-insensitive), CREATE TABLE
+' types and IDENTITY. String "+" and int results of COUNT/SUM are done by the operator and aggregates
+' that Program.Setup creates; "@name" parameters are left to Npgsql.
 
 Public Class Tok
     ''' <summary>w word, q quoted name (S without its brackets), s string, n number, p @name, o other, " " space.</summary>
@@ -13,7 +13,7 @@ Public Class Tok
     Public Function Iz(word As String) As Boolean
         Return K = "w"c AndAlso String.Equals(S, word, StringComparison.OrdinalIgnoreCase)
     End Function
-    ''' <summary>The token as Tk-SQL text.</summary>
+    ''' <summary>The token as T-SQL text.</summary>
     Public Function Src() As String
         Return If(K = "q"c, "[" & S & "]", S)
     End Function
@@ -37,10 +37,6 @@ Public Class Rewriter
                 r.Add(New Tok(" "c, sql.Substring(i, j - i)))
             ElseIf c = "-"c AndAlso j < n AndAlso sql(j) = "-"c Then
                 While j < n AndAlso sql(j) <> vbLf : j += 1 : End While
-                r.Add(New Tok(" "c, " "))
-            ElseIf c = "/"c AndAlso j < n AndAlso sql(j) = "*"c Then
-                j = sql.IndexOf("*/", j + 1)
-                j = If(j < 0, n, j + 2)
                 r.Add(New Tok(" "c, " "))
             ElseIf c = "'"c OrElse ((c = "N"c OrElse c = "n"c) AndAlso j < n AndAlso sql(j) = "'"c) Then
                 Dim st = If(c = "'"c, i, j)
@@ -72,8 +68,8 @@ Public Class Rewriter
         Return r
     End Function
 
-    ''' <summary>Cuts a batch into statements at ";", at blank lines (LINQ to SQL's separator) and before
-    ''' "SET option" (SqlClient's SchemaOnly wrapper), at the outer level. A procedure is one statement.</summary>
+    ''' <summary>Cuts a batch into statements at ";" and at blank lines (LINQ to SQL's separator), at the
+    ''' outer level. A procedure is one statement.</summary>
     Public Shared Function Split(toks As List(Of Tok)) As List(Of List(Of Tok))
         Dim r As New List(Of List(Of Tok)), cur As New List(Of Tok), depth = 0
         Dim w = toks.Where(Function(x) x.K <> " "c).Take(2).ToList
@@ -85,10 +81,6 @@ Public Class Rewriter
             If t.S = "(" Then depth += 1
             If t.S = ")" Then depth -= 1
             Dim cut = depth = 0 AndAlso ((t.K = "o"c AndAlso t.S = ";") OrElse (t.K = " "c AndAlso Regex.IsMatch(t.S, "\n[ \t\r]*\n")))
-            If depth = 0 AndAlso t.Iz("SET") AndAlso i + 2 < toks.Count AndAlso
-                {"FMTONLY", "NO_BROWSETABLE", "NOCOUNT", "ANSI_NULLS", "QUOTED_IDENTIFIER", "XACT_ABORT", "DATEFORMAT", "LANGUAGE", "TRANSACTION", "TEXTSIZE", "ARITHABORT"}.Contains(toks(i + 2).S.ToUpperInvariant) Then
-                r.Add(cur) : cur = New List(Of Tok)
-            End If
             If cut Then
                 r.Add(cur) : cur = New List(Of Tok)
             Else
@@ -130,31 +122,22 @@ Public Class Rewriter
         Return String.Concat(Tk.Skip(a).Take(b - a).Where(Function(x) x.K <> " "c).Select(Function(x) x.S))
     End Function
 
-    ''' <summary>PostgreSQL type for a Tk-SQL type such as Decimal(29,4), NVarChar(MAX), DATETIME.</summary>
+    ''' <summary>PostgreSQL type for a T-SQL type such as Decimal(29,4), NVarChar(MAX), DATETIME.</summary>
     Public Shared Function PgType(ty As String) As String
         ty = ty.Replace(" ", "").ToLowerInvariant
         Dim nm = ty.Split("("c)(0), arg = ty.Substring(nm.Length)
         Select Case nm
             Case "int", "integer" : Return "int"
-            Case "bigint", "smallint", "real", "date", "text" : Return nm
-            Case "tinyint" : Return "smallint"
-            Case "bit" : Return "boolean"
-            Case "float" : Return "float8"
+            Case "bigint", "text" : Return nm
             Case "datetime", "smalldatetime", "datetime2" : Return "timestamp"
             Case "decimal", "numeric" : Return "numeric" & arg
             Case "money" : Return "numeric(19,4)"
             Case "nvarchar", "varchar" : Return If(arg = "" OrElse arg = "(max)", "text", "varchar" & arg)
             Case "nchar", "char" : Return "char" & arg
             Case "ntext" : Return "text"
-            Case "uniqueidentifier" : Return "uuid"
-            Case "varbinary", "binary", "image" : Return "bytea"
         End Select
         Return ty
     End Function
-
-    Private Shared ReadOnly Parts As New Dictionary(Of String, String) From {
-        {"yy", "year"}, {"yyyy", "year"}, {"qq", "quarter"}, {"q", "quarter"}, {"mm", "month"}, {"m", "month"},
-        {"dy", "doy"}, {"dayofyear", "doy"}, {"dd", "day"}, {"d", "day"}, {"hh", "hour"}, {"mi", "minute"}, {"n", "minute"}, {"ss", "second"}, {"s", "second"}}
 
     Public Function Rw() As String
         Return Rw(0, Tk.Count)
@@ -177,27 +160,16 @@ Public Class Rewriter
                 sb.Append(""""c).Append(t.S.ToLowerInvariant).Append(""""c)
                 i += 1 : Continue While
             End If
-            If t.K = "p"c AndAlso t.S.ToUpperInvariant = "@@IDENTITY" Then
-                sb.Append("lastval()") : i += 1 : Continue While
-            End If
             If t.K = "w"c AndAlso nx < b AndAlso Tk(nx).S = "(" Then
                 Dim e = Match(nx), ar = Args(nx + 1, e), f As String = Nothing
                 Select Case t.S.ToUpperInvariant
                     Case "CONVERT"
                         Dim ty = PgType(Text(ar(0)(0), ar(0)(1))), x = Rw(ar(1)(0), ar(1)(1))
                         ' style 103 (and any style given for a date): dd/mm/yyyy
-                        If ar.Count > 2 AndAlso (ty = "timestamp" OrElse ty = "date") Then x = "to_timestamp(" & x & ", 'DD/MM/YYYY HH24:MI:SS')"
+                        If ar.Count > 2 AndAlso ty = "timestamp" Then x = "to_timestamp(" & x & ", 'DD/MM/YYYY HH24:MI:SS')"
                         f = "CAST(" & x & " AS " & ty & ")"
-                    Case "CAST"
-                        Dim k = e - 1
-                        While k > nx AndAlso Not Tk(k).Iz("AS") : k -= 1 : End While
-                        f = "CAST(" & Rw(nx + 1, k) & " AS " & PgType(Text(k + 1, e)) & ")"
                     Case "DATEPART"
-                        Dim p = Text(ar(0)(0), ar(0)(1)).ToLowerInvariant
-                        f = "CAST(date_part('" & If(Parts.ContainsKey(p), Parts(p), p) & "', " & Rw(ar(1)(0), ar(1)(1)) & ") AS int)"
-                    Case "ISNULL" : f = "COALESCE(" & Rw(nx + 1, e) & ")"
-                    Case "SCOPE_IDENTITY" : f = "lastval()"
-                    Case "GETDATE" : f = "LOCALTIMESTAMP"
+                        f = "CAST(date_part('" & Text(ar(0)(0), ar(0)(1)).ToLowerInvariant & "', " & Rw(ar(1)(0), ar(1)(1)) & ") AS int)"
                 End Select
                 If f IsNot Nothing Then
                     sb.Append(f) : i = e + 1 : Continue While
@@ -206,17 +178,10 @@ Public Class Rewriter
             If t.Iz("LIKE") Then
                 sb.Append("ILIKE") : i += 1 : Continue While   ' the CI collation (Session.Collation)
             End If
-            If t.Iz("TOP") AndAlso nx < b Then
-                Dim before = sb.ToString.TrimEnd
-                If before.EndsWith("SELECT", StringComparison.OrdinalIgnoreCase) OrElse before.EndsWith("DISTINCT", StringComparison.OrdinalIgnoreCase) Then
-                    If Tk(nx).S = "(" Then
-                        Dim e = Match(nx)
-                        limit = Rw(nx + 1, e) : i = e + 1
-                    Else
-                        limit = Tk(nx).S : i = nx + 1
-                    End If
-                    Continue While
-                End If
+            If t.Iz("TOP") AndAlso nx < b AndAlso Tk(nx).S = "(" AndAlso sb.ToString.TrimEnd.EndsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then
+                Dim e = Match(nx)
+                limit = Rw(nx + 1, e) : i = e + 1
+                Continue While
             End If
             sb.Append(t.S) : i += 1
         End While

@@ -1,6 +1,6 @@
 ' Stand-in for Microsoft SQL Server: one client connection. It answers the TDS requests (prelogin,
-' login, SQL batch, RPC sp_executesql or procedure by name, transaction manager) with the tokens that
-' SqlClient reads, running the statements on its own PostgreSQL connection.
+' login, SQL batch, RPC sp_executesql) with the tokens that SqlClient reads, running the statements on
+' its own PostgreSQL connection.
 
 ''' <summary>A parameter: @name, value, type for Npgsql, output flag.</summary>
 Public Class Prm
@@ -17,8 +17,8 @@ Public Class Session
 
     Public W As New Buf
     Public Errors As New List(Of String)
-    Private Cn As NpgsqlConnection, Tx As NpgsqlTransaction, TxId As Long
-    Private FmtOnly As Boolean, InProc As Boolean, LastDone As Integer = -1
+    Private Cn As NpgsqlConnection
+    Private InProc As Boolean, LastDone As Integer = -1
     Private Names As New Dictionary(Of String, String)
     Private Shared ReadOnly Idents As New Dictionary(Of String, String)   ' table -> identity column ("" none)
     Private Shared ReadOnly Collation As Byte() = {9, 4, &HD0, 0, &H34}   ' Latin1_General_CI_AS
@@ -34,11 +34,6 @@ Public Class Session
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Cn?.Dispose()
-    End Sub
-
-    ''' <summary>A pooled connection handed out again: no transaction, no FMTONLY.</summary>
-    Public Sub Reset()
-        Tx?.Rollback() : Tx = Nothing : FmtOnly = False
     End Sub
 
     ' ---------- tokens ----------
@@ -116,20 +111,12 @@ Public Class Session
 
     Public Sub Rpc(r As Rd)
         r.SkipHeaders()
-        Dim nl = r.U16(), name As String = Nothing, procId = 0
-        If nl = &HFFFF Then procId = r.U16() Else name = r.Uc(nl)
+        If r.U16() <> &HFFFF OrElse r.U16() <> 10 Then Throw New NotSupportedException("RPC other than sp_executesql")
         r.U16()
-        Dim ps = ReadParams(r), ok As Boolean, fmt = FmtOnly   ' a SET inside the call ends with it
+        Dim ps = ReadParams(r)   ' sp_executesql: statement, declarations, then the parameters
         InProc = True : LastDone = -1
-        If procId = 10 Then   ' sp_executesql: statement, declarations, then the parameters
-            Dim user = ps.Skip(1).Where(Function(p) p.Name <> "" AndAlso Not p.Name.Equals("@params", StringComparison.OrdinalIgnoreCase)).ToList
-            ok = RunText(CStr(ps(0).Value), user)
-        ElseIf name IsNot Nothing Then
-            ok = RunProc(name, ps)
-        Else
-            Err("RPC procedure id " & procId & " is not supported")
-        End If
-        FmtOnly = fmt
+        Dim user = ps.Skip(1).Where(Function(p) p.Name <> "" AndAlso Not p.Name.Equals("@params", StringComparison.OrdinalIgnoreCase)).ToList
+        Dim ok = RunText(CStr(ps(0).Value), user)
         If ok Then W.B(&H79) : W.I32(0)
         For k = 0 To ps.Count - 1
             If Not ps(k).Output Then Continue For
@@ -140,29 +127,6 @@ Public Class Session
         Done(&HFE, If(ok, 0, 2), 0, 0)
     End Sub
 
-    ''' <summary>Transaction manager: 5 begin, 7 commit, 8 rollback (ENVCHANGE 8/9/10).</summary>
-    Public Sub Tm(r As Rd)
-        r.SkipHeaders()
-        Dim req = r.U16(), ok = True
-        Try
-            Select Case req
-                Case 5
-                    If Tx Is Nothing Then Tx = Cn.BeginTransaction()
-                    TxId += 1
-                    Env(8, BitConverter.GetBytes(TxId), {})
-                Case 7, 8
-                    If Tx IsNot Nothing Then
-                        If req = 7 Then Tx.Commit() Else Tx.Rollback()
-                    End If
-                    Tx = Nothing
-                    Env(If(req = 7, 9, 10), {}, BitConverter.GetBytes(TxId))
-            End Select
-        Catch ex As Exception
-            Tx = Nothing : Err(ex.Message) : ok = False
-        End Try
-        Done(&HFD, If(ok, 0, 2), 0, 0)
-    End Sub
-
     Private Function ReadParams(r As Rd) As List(Of Prm)
         Dim ps As New List(Of Prm)
         While r.Pos < r.D.Length
@@ -170,29 +134,20 @@ Public Class Session
             p.Output = (r.B() And 1) <> 0
             Dim ty = r.B()
             Select Case ty
-                Case &H26, &H68, &H6D, &H6F, &H24   ' int, bit, float, datetime, guid: max length, length, bytes
+                Case &H26, &H6D, &H6F   ' int, float, datetime: max length, length, bytes
                     Dim max = r.B(), n = r.B(), v = r.Take(n)
                     Select Case ty
                         Case &H26
-                            p.Type = If(max = 8, NpgsqlDbType.Bigint, If(max = 4, NpgsqlDbType.Integer, NpgsqlDbType.Smallint))
-                            If n = 1 Then p.Value = CShort(v(0))
-                            If n = 2 Then p.Value = BitConverter.ToInt16(v, 0)
+                            p.Type = If(max = 8, NpgsqlDbType.Bigint, NpgsqlDbType.Integer)
                             If n = 4 Then p.Value = BitConverter.ToInt32(v, 0)
                             If n = 8 Then p.Value = BitConverter.ToInt64(v, 0)
-                        Case &H68
-                            p.Type = NpgsqlDbType.Boolean
-                            If n > 0 Then p.Value = v(0) <> 0
                         Case &H6D
-                            p.Type = If(max = 4, NpgsqlDbType.Real, NpgsqlDbType.Double)
-                            If n = 4 Then p.Value = BitConverter.ToSingle(v, 0)
+                            p.Type = NpgsqlDbType.Double
                             If n = 8 Then p.Value = BitConverter.ToDouble(v, 0)
                         Case &H6F
                             p.Type = NpgsqlDbType.Timestamp
                             If n = 8 Then p.Value = Day0.AddDays(BitConverter.ToInt32(v, 0)).AddTicks(BitConverter.ToUInt32(v, 4) * 100000L \ 3)
                             If n = 4 Then p.Value = Day0.AddDays(BitConverter.ToUInt16(v, 0)).AddMinutes(BitConverter.ToUInt16(v, 2))
-                        Case &H24
-                            p.Type = NpgsqlDbType.Uuid
-                            If n = 16 Then p.Value = New Guid(v)
                     End Select
                 Case &H6A, &H6C   ' decimal: max length, precision, scale; length, sign, magnitude
                     r.B() : r.B()
@@ -203,9 +158,9 @@ Public Class Session
                         Array.Copy(r.Take(n - 1), m, n - 1)
                         p.Value = New Decimal(BitConverter.ToInt32(m, 0), BitConverter.ToInt32(m, 4), BitConverter.ToInt32(m, 8), sign = 0, CByte(scale))
                     End If
-                Case &HE7, &HA7, &HEF, &HAF, &H63, &H23, &HA5, &HAD   ' strings and binary
+                Case &HE7, &HA7, &HEF, &HAF, &H63, &H23   ' strings
                     Dim big = ty = &H63 OrElse ty = &H23, max = If(big, r.I32(), r.U16()), data As Byte() = Nothing
-                    If ty <> &HA5 AndAlso ty <> &HAD Then r.Pos += 5   ' collation
+                    r.Pos += 5   ' collation
                     If max = &HFFFF Then   ' PLP: total length, then chunks up to a zero one
                         Dim total = BitConverter.ToInt64(r.Take(8), 0)
                         If total <> -1 Then
@@ -221,15 +176,9 @@ Public Class Session
                         Dim n = If(big, r.I32(), r.U16())
                         If n <> &HFFFF AndAlso n <> -1 Then data = r.Take(n)
                     End If
-                    If ty = &HA5 OrElse ty = &HAD Then
-                        p.Type = NpgsqlDbType.Bytea : p.Value = data
-                    ElseIf data IsNot Nothing Then
+                    If data IsNot Nothing Then
                         p.Value = If(ty = &HE7 OrElse ty = &HEF OrElse ty = &H63, Encoding.Unicode, Encoding.GetEncoding(1252)).GetString(data)
                     End If
-                Case &H28   ' date
-                    p.Type = NpgsqlDbType.Date
-                    Dim n = r.B()
-                    If n = 3 Then p.Value = New DateTime(1, 1, 1).AddDays(r.B() Or (r.B() << 8) Or (r.B() << 16))
                 Case Else
                     Throw New NotSupportedException("parameter type 0x" & Hex(ty))
             End Select
@@ -252,23 +201,18 @@ Public Class Session
         Dim words = toks.Where(Function(t) t.K <> " "c).ToList
         Dim w0 = words(0).S.ToUpperInvariant, w1 = If(words.Count > 1, words(1).S.ToUpperInvariant, "")
         Try
-            If w0 = "SET" Then
-                If w1 = "FMTONLY" Then FmtOnly = words(2).Iz("ON")
-                Return True
-            End If
             If (w0 = "CREATE" OrElse w0 = "ALTER") AndAlso (w1 = "PROC" OrElse w1 = "PROCEDURE") Then
                 SaveProc(toks) : Done(If(InProc, &HFF, &HFD), 1, 0, 0) : Return True
             End If
             If w0 = "EXEC" OrElse w0 = "EXECUTE" Then Return ExecCall(words, ps)
             Dim rw As New Rewriter(toks), table = w0 = "CREATE" AndAlso w1 = "TABLE"
             Dim pg = If(table, rw.CreateTable(), rw.Rw())
-            If FmtOnly AndAlso w0 <> "SELECT" Then Return True
-            Using cmd As New NpgsqlCommand(pg, Cn, Tx)
+            Using cmd As New NpgsqlCommand(pg, Cn)
                 For Each p In ps
                     If Not words.Any(Function(t) t.K = "p"c AndAlso t.S.Equals(p.Name, StringComparison.OrdinalIgnoreCase)) Then Continue For
                     cmd.Parameters.Add(New NpgsqlParameter(p.Name.Substring(1), p.Type) With {.Value = If(p.Value, DBNull.Value)})
                 Next
-                Using rd = cmd.ExecuteReader(If(FmtOnly, CommandBehavior.SchemaOnly, CommandBehavior.Default))
+                Using rd = cmd.ExecuteReader()
                     If rd.FieldCount > 0 Then
                         WriteResult(rd, Spellings(toks))
                     Else
@@ -278,7 +222,7 @@ Public Class Session
                 End Using
             End Using
             If table Then SaveNames(rw.Declared)
-            If w0 = "INSERT" AndAlso Not FmtOnly Then SyncIdentity(words)
+            If w0 = "INSERT" Then SyncIdentity(words)
             Return True
         Catch ex As PostgresException
             Err(ex.MessageText & If(ex.Detail Is Nothing, "", " (" & ex.Detail & ")"))
@@ -297,7 +241,7 @@ Public Class Session
         Dim table = words(i).S.ToLowerInvariant, col As String = Nothing
         SyncLock Idents
             If Not Idents.TryGetValue(table, col) Then
-                Using cmd As New NpgsqlCommand("SELECT attname FROM pg_attribute WHERE attrelid = to_regclass(@t) AND attnum > 0 AND pg_get_serial_sequence(@t, attname) IS NOT NULL", Cn, Tx)
+                Using cmd As New NpgsqlCommand("SELECT attname FROM pg_attribute WHERE attrelid = to_regclass(@t) AND attnum > 0 AND pg_get_serial_sequence(@t, attname) IS NOT NULL", Cn)
                     cmd.Parameters.AddWithValue("t", table)
                     col = Convert.ToString(cmd.ExecuteScalar())
                 End Using
@@ -306,7 +250,7 @@ Public Class Session
         End SyncLock
         If col = "" OrElse Not words.Skip(i + 2).TakeWhile(Function(t) t.S <> ")").Any(Function(t) t.S.ToLowerInvariant = col) Then Return
         Dim q = String.Format("SELECT setval(pg_get_serial_sequence('{0}', '{1}'), max(""{1}"")) FROM ""{0}"" HAVING max(""{1}"") IS NOT NULL", table, col)
-        Using cmd As New NpgsqlCommand(q, Cn, Tx)
+        Using cmd As New NpgsqlCommand(q, Cn)
             cmd.ExecuteNonQuery()
         End Using
     End Sub
@@ -327,7 +271,7 @@ Public Class Session
     Private Sub SaveNames(declared As List(Of String))
         For Each n In declared
             Names(n.ToLowerInvariant) = n
-            Using cmd As New NpgsqlCommand("INSERT INTO tds_names VALUES (@l, @n) ON CONFLICT (lname) DO UPDATE SET name = EXCLUDED.name", Cn, Tx)
+            Using cmd As New NpgsqlCommand("INSERT INTO tds_names VALUES (@l, @n) ON CONFLICT (lname) DO UPDATE SET name = EXCLUDED.name", Cn)
                 cmd.Parameters.AddWithValue("l", n.ToLowerInvariant)
                 cmd.Parameters.AddWithValue("n", n)
                 cmd.ExecuteNonQuery()
@@ -358,7 +302,7 @@ Public Class Session
         decl = decl.Select(Function(x) x.Split(" "c)(0) & " " & Rewriter.PgType(x.Split(" "c)(1).Split("="c)(0))).ToList
         Dim bodyAt = toks.IndexOf(words(asAt)) + 1
         Dim body = String.Concat(toks.Skip(bodyAt).Select(Function(t) t.Src()))
-        Using cmd As New NpgsqlCommand("INSERT INTO tds_procs VALUES (@n, @p, @b) ON CONFLICT (name) DO UPDATE SET params = EXCLUDED.params, body = EXCLUDED.body", Cn, Tx)
+        Using cmd As New NpgsqlCommand("INSERT INTO tds_procs VALUES (@n, @p, @b) ON CONFLICT (name) DO UPDATE SET params = EXCLUDED.params, body = EXCLUDED.body", Cn)
             cmd.Parameters.AddWithValue("n", name)
             cmd.Parameters.AddWithValue("p", String.Join(vbLf, decl))
             cmd.Parameters.AddWithValue("b", body)
@@ -366,7 +310,7 @@ Public Class Session
         End Using
     End Sub
 
-    ''' <summary>EXEC [@rv =] [dbo].X @a = @p0, @b = 1, ... (values: parameters or literals).</summary>
+    ''' <summary>EXEC [@rv =] [dbo].X @a = @p0, @b = @p1, ...</summary>
     Private Function ExecCall(words As List(Of Tok), ps As List(Of Prm)) As Boolean
         Dim i = 1
         If words.Count > 2 AndAlso words(1).K = "p"c AndAlso words(2).S = "=" Then i = 3
@@ -377,39 +321,28 @@ Public Class Session
         End While
         Dim args As New List(Of Prm)
         While i < words.Count
-            Dim a As New Prm
-            If i + 1 < words.Count AndAlso words(i).K = "p"c AndAlso words(i + 1).S = "=" Then a.Name = words(i).S : i += 2
-            Dim neg = words(i).S = "-"
-            If neg Then i += 1
-            Dim t = words(i)
-            Select Case t.K
-                Case "p"c : a.Value = ps.FirstOrDefault(Function(x) x.Name.Equals(t.S, StringComparison.OrdinalIgnoreCase))?.Value
-                Case "s"c : a.Value = t.S.Substring(1, t.S.Length - 2).Replace("''", "'")
-                Case "n"c : a.Value = Decimal.Parse(If(neg, "-", "") & t.S, Globalization.CultureInfo.InvariantCulture)
-            End Select
-            args.Add(a)
-            i += 2   ' the value and the comma
+            Dim t = words(i + 2)
+            args.Add(New Prm With {.Name = words(i).S, .Value = ps.FirstOrDefault(Function(x) x.Name.Equals(t.S, StringComparison.OrdinalIgnoreCase))?.Value})
+            i += 4   ' name, "=", the value and the comma
         End While
         Return RunProc(name, args)
     End Function
 
-    ''' <summary>Runs a kept procedure with the given arguments (by name, else by position).</summary>
+    ''' <summary>Runs a kept procedure with the given arguments (by name).</summary>
     Private Function RunProc(name As String, args As List(Of Prm)) As Boolean
-        Dim key = name.Split("."c).Last.Trim("["c, "]"c).ToLowerInvariant, decl As String = Nothing, body As String = Nothing
-        Using cmd As New NpgsqlCommand("SELECT params, body FROM tds_procs WHERE name = @n", Cn, Tx)
+        Dim key = name.ToLowerInvariant, decl As String = Nothing, body As String = Nothing
+        Using cmd As New NpgsqlCommand("SELECT params, body FROM tds_procs WHERE name = @n", Cn)
             cmd.Parameters.AddWithValue("n", key)
             Using rd = cmd.ExecuteReader()
                 If rd.Read Then decl = rd.GetString(0) : body = rd.GetString(1)
             End Using
         End Using
         If body Is Nothing Then Err("Could not find stored procedure '" & name & "'.", 2812) : Return False
-        Dim ps As New List(Of Prm), k = 0
+        Dim ps As New List(Of Prm)
         For Each d In decl.Split(vbLf(0), StringSplitOptions.RemoveEmptyEntries)
             Dim nm = d.Split(" "c)(0), ty = d.Substring(nm.Length + 1)
             Dim a = args.FirstOrDefault(Function(x) nm.Equals(x.Name, StringComparison.OrdinalIgnoreCase))
-            If a Is Nothing AndAlso k < args.Count AndAlso String.IsNullOrEmpty(args(k).Name) Then a = args(k)
             ps.Add(New Prm With {.Name = nm, .Type = NpgType(ty), .Value = ToType(a?.Value, ty)})
-            k += 1
         Next
         Return RunText(body, ps)
     End Function
@@ -418,13 +351,8 @@ Public Class Session
         Select Case ty.Split("("c)(0)
             Case "int" : Return NpgsqlDbType.Integer
             Case "bigint" : Return NpgsqlDbType.Bigint
-            Case "smallint" : Return NpgsqlDbType.Smallint
             Case "numeric" : Return NpgsqlDbType.Numeric
-            Case "float8" : Return NpgsqlDbType.Double
-            Case "real" : Return NpgsqlDbType.Real
             Case "timestamp" : Return NpgsqlDbType.Timestamp
-            Case "date" : Return NpgsqlDbType.Date
-            Case "boolean" : Return NpgsqlDbType.Boolean
         End Select
         Return NpgsqlDbType.Unknown
     End Function
@@ -434,12 +362,8 @@ Public Class Session
         Select Case ty.Split("("c)(0)
             Case "int" : Return CInt(v)
             Case "bigint" : Return CLng(v)
-            Case "smallint" : Return CShort(v)
             Case "numeric" : Return CDec(v)
-            Case "float8" : Return CDbl(v)
-            Case "real" : Return CSng(v)
-            Case "timestamp", "date" : Return CDate(v)
-            Case "boolean" : Return CBool(v)
+            Case "timestamp" : Return CDate(v)
         End Select
         Return CStr(v)
     End Function
@@ -490,11 +414,7 @@ Public Class Session
         Select Case True
             Case dt = "integer" : c.Len = 4
             Case dt = "bigint" : c.Len = 8
-            Case dt = "smallint" : c.Len = 2
-            Case dt = "boolean" : c.Ty = &H68 : c.Len = 1
-            Case dt = "double precision" : c.Ty = &H6D : c.Len = 8
-            Case dt = "real" : c.Ty = &H6D : c.Len = 4
-            Case dt.StartsWith("timestamp") OrElse dt = "date" : c.Ty = &H6F : c.Len = 8
+            Case dt.StartsWith("timestamp") : c.Ty = &H6F : c.Len = 8
             Case dt.StartsWith("numeric")
                 c.Ty = &H6C : c.Len = 17
                 If dt.Contains(","c) Then c.Scale = CInt(dt.Split(","c)(1).TrimEnd(")"c))
@@ -515,13 +435,9 @@ Public Class Session
                 W.U16(len) : W.Write(s, 0, len)
             Case &H26
                 W.B(c.Len)
-                If c.Len = 2 Then W.U16(CInt(v)) Else If c.Len = 4 Then W.I32(CInt(v)) Else W.I64(CLng(v))
-            Case &H68 : W.B(1) : W.B(If(CBool(v), 1, 0))
-            Case &H6D
-                W.B(c.Len)
-                W.Bytes(If(c.Len = 4, BitConverter.GetBytes(CSng(v)), BitConverter.GetBytes(CDbl(v))))
+                If c.Len = 4 Then W.I32(CInt(v)) Else W.I64(CLng(v))
             Case &H6F
-                Dim d = If(TypeOf v Is DateOnly, DirectCast(v, DateOnly).ToDateTime(TimeOnly.MinValue), CDate(v))
+                Dim d = CDate(v)
                 Dim ticks = CLng(Math.Round(d.TimeOfDay.Ticks * 3 / 100000.0))
                 W.B(8) : W.I32((d.Date - Day0).Days) : W.I32(CInt(ticks))
             Case &H6C
