@@ -97,11 +97,19 @@ Partial Public Module Analyse
                         End Try
                     Next
                     ' The other-categories cell holds summed revenue until here, where it becomes
-                    ' a share of the salesperson's revenue, e.g. 300 of 1200 gives 0.25.
-                    mySht(cst_Cat_RowAutreCateg, myExcelCA).Value = CDbl(mySht(cst_Cat_RowAutreCateg, myExcelCA).Value) / Convert.ToDouble(vend.ca)
+                    ' a share of the salesperson's revenue, e.g. 300 of 1200 gives 0.25; 0 with no revenue.
+                    If vend.ca = 0 Then
+                        mySht(cst_Cat_RowAutreCateg, myExcelCA).Value = 0
+                    Else
+                        mySht(cst_Cat_RowAutreCateg, myExcelCA).Value = CDbl(mySht(cst_Cat_RowAutreCateg, myExcelCA).Value) / Convert.ToDouble(vend.ca)
+                    End If
                     ' Sales value over purchase cost, e.g. 1500 sold against 1000 bought gives
-                    ' 1.5.
-                    mySht(cst_Cat_RowTotMarge, myExcelCA).Value = totCA / totMarge
+                    ' 1.5; 0 with no purchase cost.
+                    If totMarge = 0 Then
+                        mySht(cst_Cat_RowTotMarge, myExcelCA).Value = 0
+                    Else
+                        mySht(cst_Cat_RowTotMarge, myExcelCA).Value = totCA / totMarge
+                    End If
                     myExcelCA += 1
                 Next
             Next

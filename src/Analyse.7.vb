@@ -94,9 +94,18 @@ Partial Public Module Analyse
 
                     Next
 
-                    dFournFeuille(cst_Fourn_RowAutreFourn, ColVendeur).Value = CATarifTot / stat.ca
-                    ' Sale value over purchase value. For example, PV 1500 and PA 1000 give 1.5.
-                    dFournFeuille(cst_Fourn_RowTotMarge, ColVendeur).Value = MargeTotTarif / MargeTot
+                    If stat.ca = 0 Then
+                        dFournFeuille(cst_Fourn_RowAutreFourn, ColVendeur).Value = 0
+                    Else
+                        dFournFeuille(cst_Fourn_RowAutreFourn, ColVendeur).Value = CATarifTot / stat.ca
+                    End If
+                    ' Sale value over purchase value. For example, PV 1500 and PA 1000 give 1.5; no
+                    ' purchase value gives 0.
+                    If MargeTot = 0 Then
+                        dFournFeuille(cst_Fourn_RowTotMarge, ColVendeur).Value = 0
+                    Else
+                        dFournFeuille(cst_Fourn_RowTotMarge, ColVendeur).Value = MargeTotTarif / MargeTot
+                    End If
 
                     ' Each salesperson of this store takes the next column.
                     ColVendeur += 1

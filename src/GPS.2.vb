@@ -102,9 +102,11 @@ Partial Public Module GPS
 
                 For Each o In categObj
                     ' The goal is stored as a percentage and written as a fraction like the
-                    ' shares, so 25 becomes 0.25.
-                    sheetCateg(CategLines(o.idCat), n + 2).Value = o.obj / 100
-                    sheetCateg(CategLines(o.idCat), n + 3).Value = o.marge
+                    ' shares, so 25 becomes 0.25. Categories without a row on the sheet are skipped.
+                    If CategLines.ContainsKey(o.idCat) Then
+                        sheetCateg(CategLines(o.idCat), n + 2).Value = o.obj / 100
+                        sheetCateg(CategLines(o.idCat), n + 3).Value = o.marge
+                    End If
                 Next
             End If
 

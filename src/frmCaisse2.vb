@@ -209,7 +209,7 @@ Public Class frmCaisse2
                 f.ShowDialog()
             End Using
         Catch ex As Exception
-
+            Syvoza.slTools.SyvozaMessage.Show("Erreur lors de l'ouverture des ventes manquées", ex.ToString, "Exception")
         End Try
     End Sub
 

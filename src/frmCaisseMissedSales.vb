@@ -101,7 +101,7 @@ Public Class frmCaisseMissedSales
             End If
 
         Catch ex As Exception
-            Syvoza.slTools.SyvozaMessage.Show("Format de code invalide", "Erreur")
+            Syvoza.slTools.SyvozaMessage.Show("Format de code invalide", ex.ToString, "Erreur")
         End Try
 
     End Sub

@@ -112,30 +112,33 @@ Public Class frmConsultCadeau
         Using cmd
             cmd.Parameters.AddWithValue("@uid", gDBConfigMgr.userId)
             dr = cmd.ExecuteReader
-            While dr.Read
+            Try
+                While dr.Read
 
-                r = fgResult.Rows.Add
-                ' The count of added rows is returned, so the caller knows how many results were
-                ' found.
-                nb += 1
-                r(colDef.id) = dr.GetInt32(0)
-                r(colDef.dateAchat) = dr.GetDateTime(1)
-                r(colDef.montant) = dr.GetDecimal(2)
-                ' Payment modes other than 1, 2 or 3 leave the payment cell empty.
-                Select Case dr.GetInt32(3)
-                    Case 1
-                        r(colDef.reglement) = "Espèces"
-                    Case 2
-                        r(colDef.reglement) = "Chèque"
-                    Case 3
-                        r(colDef.reglement) = "Carte"
+                    r = fgResult.Rows.Add
+                    ' The count of added rows is returned, so the caller knows how many results were
+                    ' found.
+                    nb += 1
+                    r(colDef.id) = dr.GetInt32(0)
+                    r(colDef.dateAchat) = dr.GetDateTime(1)
+                    r(colDef.montant) = dr.GetDecimal(2)
+                    ' Payment modes other than 1, 2 or 3 leave the payment cell empty.
+                    Select Case dr.GetInt32(3)
+                        Case 1
+                            r(colDef.reglement) = "Espèces"
+                        Case 2
+                            r(colDef.reglement) = "Chèque"
+                        Case 3
+                            r(colDef.reglement) = "Carte"
 
-                End Select
-                r(colDef.nomVendeur) = dr.GetString(4)
-                r(colDef.nomMag) = dr.GetString(5)
-            End While
-            dr.Close()
-            dr = Nothing
+                    End Select
+                    r(colDef.nomVendeur) = dr.GetString(4)
+                    r(colDef.nomMag) = dr.GetString(5)
+                End While
+            Finally
+                dr.Close()
+                dr = Nothing
+            End Try
         End Using
 
         EndDatabaseSearch()

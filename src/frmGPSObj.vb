@@ -126,9 +126,12 @@ Public Class frmGPSObj
             Dim objs = From o In dc.BRARERA_GPSCategs Where o.idMag = Me.IdMag And o.mois = strMois Select o.idCat, o.obj, o.marge
 
             For Each o In objs
-                ' pour avoir l'objectif en %
-                fgObj(gridLines(o.idCat), colObj) = o.obj / 100
-                fgObj(gridLines(o.idCat), colMarge) = o.marge
+                ' Rows for categories that are not in CategList are skipped.
+                If gridLines.ContainsKey(o.idCat) Then
+                    ' pour avoir l'objectif en %
+                    fgObj(gridLines(o.idCat), colObj) = o.obj / 100
+                    fgObj(gridLines(o.idCat), colMarge) = o.marge
+                End If
             Next
         End Using
 

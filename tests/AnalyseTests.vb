@@ -90,6 +90,9 @@ Public Class AnalyseTests
     <Fact>
     Public Sub TheAnalysisWritesBothWorkbooks()
         Shop()
+        ' Seller Zoe of B sold nothing: no revenue and no purchase cost.
+        Db.Insert("Vendeur", "id, nom, prenom, idMag", {3, "Roy", "Zoe", 2})
+        Db.Insert("StatVendeur", "idMag, date, idVendeur, totVente, reelNbrVente, reelNbrArticle", {2, #1/10/2024#, 3, 0, 0, 0})
         Dim b = RunAnalysis({"Mag A", "Mag B"}, {"Mag B", "Mag C"}, open:=True)
         ' One sheet per analysed store, named after it.
         For Each file In Outputs()
@@ -113,6 +116,8 @@ Public Class AnalyseTests
         ' Jean's sales, clients, articles and days.
         Assert.Equal({110.0, 2.0, 6.0, 1.0}, Column(b(0).Sheets(0), 22, 54, 55, 58, 62))
         Assert.Equal({7.0, 7.0, 5.0, 50.0}, Nums(b(0).Sheets(1), 8, 1, 3, 14, 16))
+        ' Zoe's other-categories and other-suppliers shares and margin ratios are 0, not an error cell.
+        Assert.Equal(New Object() {0.0, 0.0, 0.0, 0.0}, {b(0).Sheets(0)(44, 24).Value, b(0).Sheets(0)(59, 24).Value, b(1).Sheets(0)(158, 24).Value, b(1).Sheets(0)(165, 24).Value})
         ' Store B: chain, stock, sales N, Jean's and Al's shares. Categories 21 and 22 share row 14.
         Dim c = b(0).Sheets(0)
         Assert.Equal({4.0, 90.0, 3.0, 20.0, 4.0, 90.0, Math.Round(90 / 110, 4), 0.0}, Nums(c, 14, 6, 8, 1, 3, 14, 16, 22, 23))
@@ -136,6 +141,9 @@ Public Class AnalyseTests
         Assert.Equal({1.0, 40.0}, Nums(b(1).Sheets(0), 9, 10, 12))
         ' OK to "Voulez-vous ouvrir les fichiers ?": the module opens them.
         Assert.Contains("Process.Start", openError)
+        ' A second analysis, store B alone in the chain: store A's sales no longer count.
+        Dispose()
+        Assert.Equal({2.0, 20.0}, Nums(RunAnalysis({"Mag B"}, {"Mag B"})(0).Sheets(0), 8, 6, 8))
     End Sub
 
     <Fact>

@@ -35,8 +35,10 @@ Public Class GpsTests
         Db.Insert("LigneCom", "idCommande, idArt, quantite, quantiteLivree, prixAchat", {1, 106, 10, 4, 25}, {1, 106, 3, 3, 25},
                   {1, 101, 5, 0, 40}, {2, 106, 100, 0, 25})
         Db.Insert("Objectif", "idMag, date, montant", {1, Day(1, 1), 10000}, {1, Day(1, 1, 20), 2000})
+        ' Objectives of March (k); category 99 has no line.
         Dim k = Text(1, 1, "MMyyyy")
-        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, k, 2, 60, 1000}, {1, Text(1, 2, "MMyyyy"), 2, 50, 900})
+        Db.Insert("BRARERA_GPSCateg", "idMag, mois, idCat, obj, marge", {1, k, 2, 60, 1000}, {1, Text(1, 2, "MMyyyy"), 2, 50, 900},
+                  {1, k, 99, 5, 5})
         Db.Insert("BRARERA_GPSFourn", "idMag, mois, idFourn, obj, marge", {1, k, 11, 40, 500}, {1, k, 13, 10, 50})
     End Sub
 
@@ -165,15 +167,16 @@ Public Class GpsTests
               {8, 43, 5000}, {10, 43, 0.7}, {10, 44, 800}, {8, 49, 300}, {12, 49, 1}, {12, 50, 3})
         Cells(f, {8, 41, 300}, {10, 41, 1}, {10, 42, 300 / 1.2 - 120}, {8, 49, 300}, {11, 49, 1}, {11, 50, 300 / 1.2 - 100})
 
-        ' Full year, own sales: one on 1 January is this year's (column 5), not last year's (column 1).
+        ' Full year, own sales: one on 1 January is this year's (column 5), not last year's (column 1), nor is next year's.
         Config(3, 2)
         For Each x In Directory.GetFiles(Folder, "GPS_*.xls") : File.Delete(x) : Next
         Db.Clear("StatVente")
-        Sales({Day(3), 1, 101, 3, 100, 40}, {Day(3, 1, 10), 1, 102, 1, 300, 100}, {Day(3, -10), 1, 104, 2, 500, 270})
+        Sales({Day(3), 1, 101, 3, 100, 40}, {Day(3, 1, 10), 1, 102, 1, 300, 100}, {Day(3, -10), 1, 104, 2, 500, 270}, {Day(3, 12), 1, 101, 1, 100, 40})
         Gps("Magasin 1")
-        c = Book("Magasin 1")(0)
+        b = Book("Magasin 1") : c = b(0)
         Assert.Equal(Text(3, 11), c(6, 89).Value)
         Cells(c, {8, 1, 0}, {8, 5, 300}, {8, 13, 300}, {8, 17, 1000})
+        Cells(b(1), {8, 1, 0}, {8, 5, 300})
     End Sub
 
     <Fact>
