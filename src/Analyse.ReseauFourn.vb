@@ -14,12 +14,12 @@ Partial Public Module Analyse
         ' layout.
         sheet1 = book.Sheets(0)
         sheet1.Name = CStr(dvMag(0)("raison_sociale"))
-        sheet1(2, 1).Value = CStr((dvMag(0)("raison_sociale")))
+        sheet1(cst_RowTitleMag, 1).Value = CStr((dvMag(0)("raison_sociale")))
 
         For iSheet = 1 To dvMag.Count - 1
             sheetx = sheet1.Clone
             sheetx.Name = CStr(dvMag(iSheet)("raison_sociale"))
-            sheetx(2, 1).Value = CStr((dvMag(iSheet)("raison_sociale")))
+            sheetx(cst_RowTitleMag, 1).Value = CStr((dvMag(iSheet)("raison_sociale")))
             book.Sheets.Add(sheetx)
         Next iSheet
 
@@ -45,7 +45,7 @@ Partial Public Module Analyse
                                 Order By montant Descending
 
             Dim sheet As XLSheet = myFournBook.Sheets(0)
-            Dim row As Integer = 8
+            Dim row As Integer = cst_Fourn_FirstFournRow
 
             ' Cleared on each call so the map starts empty and holds only the current period's
             ' suppliers.
@@ -67,8 +67,8 @@ Partial Public Module Analyse
 
                     sheet(row, 0).Value = x.raison_sociale
                     ' Adds to whatever the template cell holds, so a blank cell counts as 0.
-                    sheet(row, 6).Value = CInt(sheet(row, 6).Value) + x.volume
-                    sheet(row, 8).Value = CDbl(sheet(row, 8).Value) + x.montant
+                    sheet(row, cst_ColReseauVol).Value = CInt(sheet(row, cst_ColReseauVol).Value) + x.volume
+                    sheet(row, cst_ColReseauMontant).Value = CDbl(sheet(row, cst_ColReseauMontant).Value) + x.montant
                 Else
                     totMontant += x.montant
                     totVolume += x.volume
@@ -79,8 +79,8 @@ Partial Public Module Analyse
 
             'cumul autres fournisseurs
             sheet(cst_Fourn_RowAutreFourn, 0).Value = "Autres ..."
-            sheet(cst_Fourn_RowAutreFourn, 6).Value = totVolume
-            sheet(cst_Fourn_RowAutreFourn, 8).Value = totMontant
+            sheet(cst_Fourn_RowAutreFourn, cst_ColReseauVol).Value = totVolume
+            sheet(cst_Fourn_RowAutreFourn, cst_ColReseauMontant).Value = totMontant
         End Using
     End Sub
 #End Region

@@ -89,9 +89,9 @@ Partial Public Module Analyse
                             LF = GetFournLine(fl.idFourn)
                             If LF > 0 Then
                                 'Qte
-                                curSheet(LF, 1).Value = fl.volume
+                                curSheet(LF, cst_Col_StockVol).Value = fl.volume
                                 'Montant
-                                curSheet(LF, 3).Value = fl.montant
+                                curSheet(LF, cst_Col_StockMontant).Value = fl.montant
                             Else
                                 ' In this branch montAutresFour holds the other suppliers'
                                 ' quantity and montFour their value.
@@ -103,9 +103,9 @@ Partial Public Module Analyse
 
                         'Les divers fournisseurs
                         'Qte
-                        curSheet(cst_Fourn_RowAutreFourn, 1).Value = montAutresFour
+                        curSheet(cst_Fourn_RowAutreFourn, cst_Col_StockVol).Value = montAutresFour
                         'Montant
-                        curSheet(cst_Fourn_RowAutreFourn, 3).Value = montFour
+                        curSheet(cst_Fourn_RowAutreFourn, cst_Col_StockMontant).Value = montFour
                     Next
                 Else
                     For ilm As Integer = 0 To .Count - 1
@@ -125,9 +125,9 @@ Partial Public Module Analyse
                             LF = GetFournLine(stk.idFourn)
                             If LF > 0 Then
                                 'Qte
-                                curSheet(LF, 1).Value = stk.Quantite
+                                curSheet(LF, cst_Col_StockVol).Value = stk.Quantite
                                 'Montant
-                                curSheet(LF, 3).Value = stk.Montant
+                                curSheet(LF, cst_Col_StockMontant).Value = stk.Montant
                             Else
                                 volAutresFour += stk.Quantite
                                 montAutresFour += stk.Montant
@@ -137,9 +137,9 @@ Partial Public Module Analyse
 
                         'Les divers fournisseurs
                         'Qte
-                        curSheet(cst_Fourn_RowAutreFourn, 1).Value = volAutresFour
+                        curSheet(cst_Fourn_RowAutreFourn, cst_Col_StockVol).Value = volAutresFour
                         'Montant
-                        curSheet(cst_Fourn_RowAutreFourn, 3).Value = montAutresFour
+                        curSheet(cst_Fourn_RowAutreFourn, cst_Col_StockMontant).Value = montAutresFour
                     Next
                 End If
 

@@ -67,9 +67,9 @@ Partial Public Module Analyse
                     posVendeurColumn.Add(gidVend, myExcelCA)
                     ' Names keep at most seven characters, e.g. "ABCDEFGHIJ" shows as "ABCDEFG".
                     If Len(vend.prenom & " " & vend.nom) <= 7 Then
-                        mySht(7, myExcelCA).Value = vend.prenom & " " & vend.nom
+                        mySht(cst_RowVendeurs, myExcelCA).Value = vend.prenom & " " & vend.nom
                     Else
-                        mySht(7, myExcelCA).Value = (vend.prenom & " " & vend.nom).Substring(0, 7)
+                        mySht(cst_RowVendeurs, myExcelCA).Value = (vend.prenom & " " & vend.nom).Substring(0, 7)
                     End If
                     mySht(cst_Cat_RowTotCA, myExcelCA).Value = vend.ca
                     mySht(cst_Cat_RowTotClient, myExcelCA).Value = vend.nbrVt

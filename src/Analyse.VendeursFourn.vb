@@ -56,9 +56,9 @@ Partial Public Module Analyse
                     ' Header row 7 holds at most 7 characters of "first last". For example, "Jean
                     ' Dupont" becomes "Jean Du".
                     If ((stat.prenom & " " & stat.nom).Length <= 7) Then
-                        dFournFeuille(7, ColVendeur).Value = stat.prenom & " " & stat.nom
+                        dFournFeuille(cst_RowVendeurs, ColVendeur).Value = stat.prenom & " " & stat.nom
                     Else
-                        dFournFeuille(7, ColVendeur).Value = (stat.prenom & " " & stat.nom).Substring(0, 7)
+                        dFournFeuille(cst_RowVendeurs, ColVendeur).Value = (stat.prenom & " " & stat.nom).Substring(0, 7)
                     End If
 
                     dFournFeuille(cst_Fourn_RowTotCA, ColVendeur).Value = stat.ca

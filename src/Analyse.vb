@@ -251,8 +251,7 @@ Partial Public Module Analyse
     Public Sub SetTitles(ByVal book As C1.C1Excel.C1XLBook)
         Dim s As C1.C1Excel.XLSheet = book.Sheets(0)
 
-        ' Row 3 is the same row as cst_RowTitleDate.
-        s(3, 0).Value = "Analyse du " + cfg.StartDateN.ToShortDateString() + " au " + cfg.EndDateN.ToShortDateString()
+        s(cst_RowTitleDate, 0).Value = "Analyse du " + cfg.StartDateN.ToShortDateString() + " au " + cfg.EndDateN.ToShortDateString()
 
         s(cst_RowTitles, cst_ColReseauVol).Value = "REAL RESEAU " & cfg.EndDateN.Year() & " EN %"
         ' Years come from EndDateN: if it falls in year N, this column shows N-1 and the next one

@@ -24,7 +24,7 @@ Partial Public Module GPS
             GPS.CategLines = New Dictionary(Of Integer, Integer)
             ' Add throws on a duplicate key, so each category may appear only once in this table.
             GPS.CategLines.Add(2, 10)
-            GPS.CategLines.Add(31, cst_ColTitlePeriode)
+            GPS.CategLines.Add(31, 11)
             GPS.CategLines.Add(12, 12)
             GPS.CategLines.Add(30, 13)
             GPS.CategLines.Add(22, 14)
@@ -45,10 +45,8 @@ Partial Public Module GPS
             GPS.CategLines.Add(10, 31)
             GPS.CategLines.Add(33, 32)
             GPS.CategLines.Add(17, 34)
-            ' These two constants serve here as category keys (18 and 11), while
-            ' cst_ColTitlePeriode also serves as a row value above.
-            GPS.CategLines.Add(cst_RowT2_TitleFourn, 35)
-            GPS.CategLines.Add(cst_ColTitlePeriode, 37)
+            GPS.CategLines.Add(18, 35)
+            GPS.CategLines.Add(11, 37)
             GPS.CategLines.Add(43, 38)
         End If
 

@@ -34,10 +34,10 @@ Partial Public Module GPS
             Dim monthLy As Integer = startDate.AddMonths(Month).Month
             ' Each month uses a block of 8 columns: share and margin last year, then target,
             ' expected margin, then share and markup this year. Month 2 starts at column 17.
-            Dim col As Integer = 1 + Month * 8
+            Dim col As Integer = cst_ColT1FirstMonth + Month * cst_ColT1MonthWidth
             If resDic.ContainsKey(monthLy) Then
                 ' Row 8 holds the store total for the month.
-                sheetFourn(8, col).Value = resDic(monthLy)
+                sheetFourn(cst_RowT1_CA, col).Value = resDic(monthLy)
                 Dim resFournDic = fournLyRes.Where(Function(x) x.Month = monthLy).ToList
                 For Each line In FournLines.Keys
                     Dim fourLyResDistinct = (From m In resFournDic Where m.idFourn = line).FirstOrDefault
@@ -52,7 +52,7 @@ Partial Public Module GPS
                     End If
                 Next
             Else
-                sheetFourn(8, col).Value = 0
+                sheetFourn(cst_RowT1_CA, col).Value = 0
             End If
 
 
@@ -70,7 +70,7 @@ Partial Public Module GPS
             Else
                 objectif = 0
             End If
-            sheetFourn(8, col + 2).Value = objectif
+            sheetFourn(cst_RowT1_CA, col + 2).Value = objectif
             ' Per-supplier targets and margins are written only when the store has a target for
             ' the month. Otherwise those cells are left untouched.
             If objectif <> 0 Then
@@ -86,7 +86,7 @@ Partial Public Module GPS
 
 
             If montantDic.ContainsKey(monthLy) Then
-                sheetFourn(8, col + 4).Value = montantDic(monthLy)
+                sheetFourn(cst_RowT1_CA, col + 4).Value = montantDic(monthLy)
                 Dim resFournDic = fournRes.Where(Function(x) x.Month = monthLy).ToList
                 For Each line In FournLines.Keys
                     Dim fourResDistinct = (From m In resFournDic Where m.idFourn = line).FirstOrDefault
@@ -106,7 +106,7 @@ Partial Public Module GPS
                     End If
                 Next
             Else
-                sheetFourn(8, col + 4).Value = 0
+                sheetFourn(cst_RowT1_CA, col + 4).Value = 0
             End If
 
         Next

@@ -49,9 +49,9 @@ Partial Public Module GPS
             ' Each month takes a block of eight columns starting at n: n and n+1 for last year,
             ' n+2 and n+3 for goals, n+4 and n+5 for the current period. For example, the third
             ' month (m = 2) starts at column 17.
-            Dim n = 1 + m * 8
+            Dim n = cst_ColT1FirstMonth + m * cst_ColT1MonthWidth
             If categ.ContainsKey(cm) Then
-                sheetCateg(8, n).Value = categ(cm)
+                sheetCateg(cst_RowT1_CA, n).Value = categ(cm)
                 ' Runs the deferred stats query again for each month and keeps only this month's
                 ' rows.
                 Dim categ_W = stats.Where(Function(x) x.Month = cm).ToList
@@ -78,7 +78,7 @@ Partial Public Module GPS
 
 
             Else
-                sheetCateg(8, n).Value = 0
+                sheetCateg(cst_RowT1_CA, n).Value = 0
             End If
 
             ' The month key is a two-digit month followed by a four-digit year.
@@ -96,7 +96,7 @@ Partial Public Module GPS
             Else
                 objVente = 0
             End If
-            sheetCateg(8, n + 2).Value = objVente
+            sheetCateg(cst_RowT1_CA, n + 2).Value = objVente
             ' Category goals are only written when the month has a nonzero sales target.
             If objVente <> 0 Then
 
@@ -111,7 +111,7 @@ Partial Public Module GPS
             End If
 
             If categCaW.ContainsKey(cm) Then
-                sheetCateg(8, n + 4).Value = categCaW(cm)
+                sheetCateg(cst_RowT1_CA, n + 4).Value = categCaW(cm)
                 Dim categ_W = statsW.Where(Function(x) x.Month = cm).ToList
 
                 For Each idGPSCateg As Integer In CategLines.Keys
@@ -127,7 +127,7 @@ Partial Public Module GPS
                     End If
                 Next
             Else
-                sheetCateg(8, n + 4).Value = 0
+                sheetCateg(cst_RowT1_CA, n + 4).Value = 0
             End If
 
 

@@ -112,7 +112,7 @@ Public Class frmCaisseMissedSales
             Exit Sub
         End If
 
-        Dim id As Integer = fgResult(fgResult.RowSel, 0)
+        Dim id As Integer = fgResult(fgResult.RowSel, coldef.id)
         dvMissedSale.Delete(dvMissedSale.Find(id))
 
         DSVenteManquee.Update()
