@@ -25,13 +25,13 @@ Partial Public Module Analyse
     Sub RepartVendeursCat()
         Dim gidMag As Integer
         Dim gidVend As Integer
-        Dim myExcelCA As Integer
+        Dim colVendeur As Integer
         Dim totCA As Double
         Dim totMarge As Double
         Dim pos As Integer
         Dim mySht As XLSheet
         Dim posVendeurColumn As New Dictionary(Of Integer, Integer)
-        Using tdc As New extZalriNoDataClassesDataContext(CType(Syvoza.slConnect.defs.gTxMgr.cx, IDbConnection))
+        Using tdc As New extZalriNoDataClassesDataContext(Syvoza.slConnect.defs.gTxMgr.cx)
             ' Ordering by revenue puts the best seller in the first column; nbrJour counts the
             ' StatVendeur rows in the period.
             Dim x = From v In tdc.Vendeurs _
@@ -52,29 +52,29 @@ Partial Public Module Analyse
                         PV = Sum(v.quantite * v.prixVente), _
                         PA = Sum(v.quantite * v.prixAchat)
 
-            For iCalalogue As Integer = 0 To dvMag.Count - 1
+            For iMag As Integer = 0 To dvMag.Count - 1
                 Application.DoEvents()
-                gidMag = CInt(dvMag(iCalalogue)("id"))
+                gidMag = CInt(dvMag(iMag)("id"))
                 ' The book needs one sheet per store, in the same order as dvMag.
-                mySht = myCategBook.Sheets(iCalalogue)
+                mySht = myCategBook.Sheets(iMag)
                 posVendeurColumn.Clear()
-                myExcelCA = cst_ColVendeur1
+                colVendeur = cst_ColVendeur1
 
                 ' x and y are deferred queries, so each loop queries the database again; they must
                 ' run inside the Using block.
                 For Each vend In From s In x Where s.idMag = gidMag
                     gidVend = vend.id
-                    posVendeurColumn.Add(gidVend, myExcelCA)
+                    posVendeurColumn.Add(gidVend, colVendeur)
                     ' Names keep at most seven characters, e.g. "ABCDEFGHIJ" shows as "ABCDEFG".
                     If Len(vend.prenom & " " & vend.nom) <= 7 Then
-                        mySht(cst_RowVendeurs, myExcelCA).Value = vend.prenom & " " & vend.nom
+                        mySht(cst_RowVendeurs, colVendeur).Value = vend.prenom & " " & vend.nom
                     Else
-                        mySht(cst_RowVendeurs, myExcelCA).Value = (vend.prenom & " " & vend.nom).Substring(0, 7)
+                        mySht(cst_RowVendeurs, colVendeur).Value = (vend.prenom & " " & vend.nom).Substring(0, 7)
                     End If
-                    mySht(cst_Cat_RowTotCA, myExcelCA).Value = vend.ca
-                    mySht(cst_Cat_RowTotClient, myExcelCA).Value = vend.nbrVt
-                    mySht(cst_Cat_RowTotVol, myExcelCA).Value = vend.nbrArt
-                    mySht(cst_Cat_RowTotJours, myExcelCA).Value = vend.nbrJour
+                    mySht(cst_Cat_RowTotCA, colVendeur).Value = vend.ca
+                    mySht(cst_Cat_RowTotClient, colVendeur).Value = vend.nbrVt
+                    mySht(cst_Cat_RowTotVol, colVendeur).Value = vend.nbrArt
+                    mySht(cst_Cat_RowTotJours, colVendeur).Value = vend.nbrJour
                     totCA = 0
                     totMarge = 0
                     For Each sv In From s In y Where s.idMag = gidMag And CInt(s.idVendeur) = gidVend
@@ -84,11 +84,11 @@ Partial Public Module Analyse
                             If pos = cst_Cat_RowAutreCateg Then
                                 ' Categories mapped to the shared other row add raw revenue here;
                                 ' the other rows add their share (categories 21 and 22 share row 14).
-                                mySht(cst_Cat_RowAutreCateg, myExcelCA).Value = CDbl(mySht(cst_Cat_RowAutreCateg, myExcelCA).Value) + Convert.ToDouble(sv.PV)
+                                mySht(cst_Cat_RowAutreCateg, colVendeur).Value = CDbl(mySht(cst_Cat_RowAutreCateg, colVendeur).Value) + Convert.ToDouble(sv.PV)
                             ElseIf vend.ca = 0 Then
-                                mySht(pos, myExcelCA).Value = 0
+                                mySht(pos, colVendeur).Value = 0
                             Else
-                                mySht(pos, myExcelCA).Value = CDbl(mySht(pos, myExcelCA).Value) + sv.PV / vend.ca
+                                mySht(pos, colVendeur).Value = CDbl(mySht(pos, colVendeur).Value) + sv.PV / vend.ca
                             End If
                             totCA += Convert.ToDouble(sv.PV)
                             totMarge += Convert.ToDouble(sv.PA)
@@ -99,18 +99,18 @@ Partial Public Module Analyse
                     ' The other-categories cell holds summed revenue until here, where it becomes
                     ' a share of the salesperson's revenue, e.g. 300 of 1200 gives 0.25; 0 with no revenue.
                     If vend.ca = 0 Then
-                        mySht(cst_Cat_RowAutreCateg, myExcelCA).Value = 0
+                        mySht(cst_Cat_RowAutreCateg, colVendeur).Value = 0
                     Else
-                        mySht(cst_Cat_RowAutreCateg, myExcelCA).Value = CDbl(mySht(cst_Cat_RowAutreCateg, myExcelCA).Value) / Convert.ToDouble(vend.ca)
+                        mySht(cst_Cat_RowAutreCateg, colVendeur).Value = CDbl(mySht(cst_Cat_RowAutreCateg, colVendeur).Value) / Convert.ToDouble(vend.ca)
                     End If
                     ' Sales value over purchase cost, e.g. 1500 sold against 1000 bought gives
                     ' 1.5; 0 with no purchase cost.
                     If totMarge = 0 Then
-                        mySht(cst_Cat_RowTotMarge, myExcelCA).Value = 0
+                        mySht(cst_Cat_RowTotMarge, colVendeur).Value = 0
                     Else
-                        mySht(cst_Cat_RowTotMarge, myExcelCA).Value = totCA / totMarge
+                        mySht(cst_Cat_RowTotMarge, colVendeur).Value = totCA / totMarge
                     End If
-                    myExcelCA += 1
+                    colVendeur += 1
                 Next
             Next
         End Using

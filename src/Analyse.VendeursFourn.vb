@@ -13,7 +13,7 @@ Partial Public Module Analyse
 
         Dim RowFourn As Integer
 
-        Dim dh As New Dictionary(Of Integer, Integer)
+        Dim posVendeurColumn As New Dictionary(Of Integer, Integer)
 
         Dim idMag As Integer
         Dim idVend As Integer
@@ -46,13 +46,13 @@ Partial Public Module Analyse
                 System.Windows.Forms.Application.DoEvents()
                 idMag = dvMag(i)("id")
                 dFournFeuille = myFournBook.Sheets(i)
-                dh.Clear()
+                posVendeurColumn.Clear()
                 ColVendeur = cst_ColVendeur1
 
                 For Each stat In VendStat.Where(Function(s) s.magId = idMag)
 
                     idVend = stat.id
-                    dh.Add(idVend, ColVendeur)
+                    posVendeurColumn.Add(idVend, ColVendeur)
                     ' Header row 7 holds at most 7 characters of "first last". For example, "Jean
                     ' Dupont" becomes "Jean Du".
                     If ((stat.prenom & " " & stat.nom).Length <= 7) Then

@@ -30,7 +30,7 @@ Partial Public Module Analyse
                 From m In bdd.StatMag Where m.date >= cfg.StartDateNMoins1 And m.date <= cfg.EndDateNMoins1 _
                 Group By idmag = m.idmag Into nbrvt = Sum(m.nbrVente), nbrJour = Count(), passage = Sum(m.nbrPassage)
 
-            Dim col As Integer
+            Dim row As Integer
             Dim PVGlobal, PAGlobal As Double
 
             For i As Integer = 0 To dvMag.Count - 1
@@ -40,11 +40,11 @@ Partial Public Module Analyse
                 Dim lstSh As XLSheet = myCategBook.Sheets(i)
                 PVGlobal = 0 : PAGlobal = 0
                 For Each x In lst.Where(Function(s) s.idMag = idMagasin)
-                    col = GetCategLine(x.idCat)
+                    row = GetCategLine(x.idCat)
                     ' Adds to the cell rather than overwriting it, so categories sharing a row are
                     ' summed. An empty cell counts as 0.
-                    lstSh(col, cst_ColAnneeNVol).Value = CInt(lstSh(col, cst_ColAnneeNVol).Value) + x.volume
-                    lstSh(col, cst_ColAnneeNMontant).Value = CDbl(lstSh(col, cst_ColAnneeNMontant).Value) + x.PV
+                    lstSh(row, cst_ColAnneeNVol).Value = CInt(lstSh(row, cst_ColAnneeNVol).Value) + x.volume
+                    lstSh(row, cst_ColAnneeNMontant).Value = CDbl(lstSh(row, cst_ColAnneeNMontant).Value) + x.PV
                     PVGlobal += x.PV : PAGlobal += x.PA
                 Next
                 ' Ratio of selling price to purchase price, e.g. 1500 / 1000 = 1.5. It goes in the
@@ -53,28 +53,28 @@ Partial Public Module Analyse
                 ' Reset the totals so last year's ratio does not include this period's sales.
                 PVGlobal = 0 : PAGlobal = 0
                 For Each x In lst1.Where(Function(s) s.idMag = idMagasin)
-                    col = GetCategLine(x.idCat)
-                    lstSh(col, cst_ColAnneeNMoins1Vol).Value = CInt(lstSh(col, cst_ColAnneeNMoins1Vol).Value) + x.volume
-                    lstSh(col, cst_ColAnneeNMoins1Montant).Value = CDbl(lstSh(col, cst_ColAnneeNMoins1Montant).Value) + x.PV
+                    row = GetCategLine(x.idCat)
+                    lstSh(row, cst_ColAnneeNMoins1Vol).Value = CInt(lstSh(row, cst_ColAnneeNMoins1Vol).Value) + x.volume
+                    lstSh(row, cst_ColAnneeNMoins1Montant).Value = CDbl(lstSh(row, cst_ColAnneeNMoins1Montant).Value) + x.PV
                     PVGlobal += x.PV : PAGlobal += x.PA
                 Next
                 If PAGlobal <> 0 Then lstSh(cst_Cat_RowTotMarge, cst_ColAnneeNMoins1Vol).Value = PVGlobal / PAGlobal
-                Dim ook2 = lstCl.FirstOrDefault(Function(s) s.idmag = idMagasin)
+                Dim clN = lstCl.FirstOrDefault(Function(s) s.idmag = idMagasin)
                 ' A store with no daily stats keeps its template cells.
-                If ook2 IsNot Nothing Then
-                    lstSh(cst_Cat_RowTotClient, cst_ColAnneeNVol).Value = ook2.nbrvt
+                If clN IsNot Nothing Then
+                    lstSh(cst_Cat_RowTotClient, cst_ColAnneeNVol).Value = clN.nbrvt
                     ' Counts the store's StatMag rows in the period, not calendar days.
-                    lstSh(cst_Cat_RowTotJours, cst_ColAnneeNVol).Value = ook2.nbrJour
-                    lstSh(cst_Cat_RowTotPassages, cst_ColAnneeNVol).Value = ook2.passage
+                    lstSh(cst_Cat_RowTotJours, cst_ColAnneeNVol).Value = clN.nbrJour
+                    lstSh(cst_Cat_RowTotPassages, cst_ColAnneeNVol).Value = clN.passage
                     ' Conversion rate, e.g. 45 sales / 300 passages = 0.15.
-                    If ook2.passage <> 0 Then lstSh(cst_Cat_RowTotRealisation, cst_ColAnneeNVol).Value = ook2.nbrvt / ook2.passage
+                    If clN.passage <> 0 Then lstSh(cst_Cat_RowTotRealisation, cst_ColAnneeNVol).Value = clN.nbrvt / clN.passage
                 End If
-                Dim ook = lstCl1.FirstOrDefault(Function(s) s.idmag = idMagasin)
-                If ook IsNot Nothing Then
-                    lstSh(cst_Cat_RowTotClient, cst_ColAnneeNMoins1Vol).Value = ook.nbrvt
-                    lstSh(cst_Cat_RowTotJours, cst_ColAnneeNMoins1Vol).Value = ook.nbrJour
-                    lstSh(cst_Cat_RowTotPassages, cst_ColAnneeNMoins1Vol).Value = ook.passage
-                    If ook.passage <> 0 Then lstSh(cst_Cat_RowTotRealisation, cst_ColAnneeNMoins1Vol).Value = ook.nbrvt / ook.passage
+                Dim clNMoins1 = lstCl1.FirstOrDefault(Function(s) s.idmag = idMagasin)
+                If clNMoins1 IsNot Nothing Then
+                    lstSh(cst_Cat_RowTotClient, cst_ColAnneeNMoins1Vol).Value = clNMoins1.nbrvt
+                    lstSh(cst_Cat_RowTotJours, cst_ColAnneeNMoins1Vol).Value = clNMoins1.nbrJour
+                    lstSh(cst_Cat_RowTotPassages, cst_ColAnneeNMoins1Vol).Value = clNMoins1.passage
+                    If clNMoins1.passage <> 0 Then lstSh(cst_Cat_RowTotRealisation, cst_ColAnneeNMoins1Vol).Value = clNMoins1.nbrvt / clNMoins1.passage
                 End If
 
             Next

@@ -277,13 +277,12 @@ Partial Public Module Analyse
             Where ((v.date >= cfg.StartDateN) And (v.date <= cfg.EndDateN) And (chaineMagList.Contains(v.idMag))) Group By idCat = c.idCat Into volume = Sum(v.quantite), montant = Sum(v.quantite * v.prixVente)
 
             For Each dr In ventesReseauQuery
-                Dim colIdx As Int32 = GetCategLine(dr.idCat)
+                Dim rowIdx As Int32 = GetCategLine(dr.idCat)
                 ' Adds to the cell instead of overwriting it, because several category ids can
                 ' land on one row (21 and 22, plus every unmapped id on row 44). An empty cell
-                ' converts to 0. GetCategLine returns a sheet row, which is passed here as the row
-                ' argument.
-                s(colIdx, Analyse.cst_ColReseauVol).Value = CInt((s(colIdx, Analyse.cst_ColReseauVol).Value)) + dr.volume
-                s(colIdx, Analyse.cst_ColReseauMontant).Value = CDbl((s(colIdx, Analyse.cst_ColReseauMontant).Value)) + dr.montant
+                ' converts to 0.
+                s(rowIdx, Analyse.cst_ColReseauVol).Value = CInt((s(rowIdx, Analyse.cst_ColReseauVol).Value)) + dr.volume
+                s(rowIdx, Analyse.cst_ColReseauMontant).Value = CDbl((s(rowIdx, Analyse.cst_ColReseauMontant).Value)) + dr.montant
             Next
 
         End Using

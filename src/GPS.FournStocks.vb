@@ -4,20 +4,20 @@ Partial Public Module GPS
 
 #Region "1er tableau : achats fournisseur"
     Private Sub T1Fourn(ByVal idMag As Integer)
-        Dim monthRes = From v In db.StatVentes _
+        Dim monthLyRes = From v In db.StatVentes _
                         Join m In db.Models On v.idMod Equals m.id _
                         Join c In db.Mod_Crits On m.id Equals c.idMod _
                         Where v.idMag = idMag And v.date >= startDate.AddYears(-1) And v.date < startDate.AddYears(-1).AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
                         Group By Month = v.date.Month Into PV = Sum(v.quantite * v.prixVente)
 
-        Dim montantLyRes = From v In db.StatVentes _
+        Dim montantRes = From v In db.StatVentes _
                            Join m In db.Models On v.idMod Equals m.id _
                            Join c In db.Mod_Crits On m.id Equals c.idMod _
                            Where v.idMag = idMag And v.date >= startDate And v.date < startDate.AddMonths(numberOfMonth) And c.idCrit = cfg.critN _
                            Group By Month = v.date.Month Into PV = Sum(v.quantite * v.prixVente)
 
-        Dim resDic As Dictionary(Of Integer, Decimal) = monthRes.ToDictionary(Function(x) x.Month, Function(y) y.PV)
-        Dim montantDic As Dictionary(Of Integer, Decimal) = montantLyRes.ToDictionary(Function(x) x.Month, Function(y) y.PV)
+        Dim resDic As Dictionary(Of Integer, Decimal) = monthLyRes.ToDictionary(Function(x) x.Month, Function(y) y.PV)
+        Dim montantDic As Dictionary(Of Integer, Decimal) = montantRes.ToDictionary(Function(x) x.Month, Function(y) y.PV)
         Dim fournLyRes = From v In db.StatVentes _
                           Join m In db.Models On v.idMod Equals m.id _
                           Join c In db.Mod_Crits On m.id Equals c.idMod _

@@ -40,13 +40,13 @@ Public Class frmCaisse2
             idVendeur = selVendeur.SelectedVendeurId
         End Using
 
-        Using ervar As New Syvoza.slTools.frmEnterNumber()
+        Using saisieMontant As New Syvoza.slTools.frmEnterNumber()
 
-            If ervar.ShowDialog("Entrez le montant du chèque", C1.Win.C1Input.FormatTypeEnum.Currency) = DialogResult.Cancel Then
+            If saisieMontant.ShowDialog("Entrez le montant du chèque", C1.Win.C1Input.FormatTypeEnum.Currency) = DialogResult.Cancel Then
                 Exit Sub
             End If
 
-            montant = CDbl(ervar.Result)
+            montant = CDbl(saisieMontant.Result)
         End Using
 
         Using selregl As New Syvoza.slCaisse.frmRegl()
@@ -87,16 +87,16 @@ Public Class frmCaisse2
         My.Computer.FileSystem.WriteAllText("c:\slairtag\panier.txt", panier, False, Encoding.Default)
 
         Try
-            Using ervar As New Syvoza.slTools.frmStatus
+            Using attente As New Syvoza.slTools.frmStatus
 
-                ervar.AllowClose = True
-                ervar.DisplayImage = Syvoza.slTools.frmStatus.StatusImageEnum.Info
+                attente.AllowClose = True
+                attente.DisplayImage = Syvoza.slTools.frmStatus.StatusImageEnum.Info
 
-                ervar.Show("Attente des informations du lecteur ... ")
+                attente.Show("Attente des informations du lecteur ... ")
 
                 ' Polls every 50 ms until the reader writes its activation file. DoEvents keeps
                 ' the status window responsive, so closing that window ends the wait.
-                While ervar.Visible AndAlso Not My.Computer.FileSystem.FileExists(kZalrinoActivationCarteCadeau)
+                While attente.Visible AndAlso Not My.Computer.FileSystem.FileExists(kZalrinoActivationCarteCadeau)
 
                     Application.DoEvents()
                     Threading.Thread.Sleep(50)
@@ -105,7 +105,7 @@ Public Class frmCaisse2
 
                 ' The status window was closed before any reply came, so the sale is reported to
                 ' the reader as cancelled and nothing is recorded.
-                If Not ervar.Visible Then
+                If Not attente.Visible Then
                     panier = String.Format("{0};{1};{2};VENTE_ANNULEE;", Now.ToShortDateString, Now.ToShortTimeString(), MyPoste.MagName)
                     My.Computer.FileSystem.WriteAllText("c:\slairtag\resultvt.txt", panier, False, Encoding.Default)
                     Exit Sub
