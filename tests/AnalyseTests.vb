@@ -1,6 +1,6 @@
 Imports C1.C1Excel
 
-' Job 6, the analysis (frmDetail.Analyse -> Analyse.StartAnalyse): the dates dialog, the chain stores,
+' The analysis (frmDetail.Analyse -> Analyse.StartAnalyse): the dates dialog, the chain stores,
 ' the analysed stores, then the category and supplier workbooks written next to the module.
 Public Class AnalyseTests
     Implements IDisposable

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Host
 Imports Syvoza.slCommun.defs
 
-' Job 2: the gift cheque sale at the till ("Ajout", frmCaisse2.SaisieCadeau), with the card reader stand-in.
+' The gift cheque sale at the till ("Ajout", frmCaisse2.SaisieCadeau), with the card reader stand-in.
 Public Class CadeauTests
     Implements IDisposable
     Private ReadOnly tickets As String = Path.Combine(Path.GetTempPath(), "cadeau-" & Guid.NewGuid().ToString("N"))

@@ -3,7 +3,7 @@ Imports System.Xml.Linq
 Imports C1.C1Excel
 Imports C1.Win.C1FlexGrid
 
-' Jobs 7-9 (GPS parameters, objectives, workbook) from frmDetail's entries. Stores 1-2, suppliers A-C (11-13); criteria
+' GPS: the parameters, the objectives and the workbook, from frmDetail's entries. Stores 1-2, suppliers A-C (11-13); criteria
 ' 1 N, 2 N-1, 3 on order, 4 N+1; categories 2 (sheet row 10) and 12 (row 12); an article's id is its model's id.
 Public Class GpsTests
     Private Shared ReadOnly Folder As String = Application.StartupPath

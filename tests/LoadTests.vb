@@ -1,6 +1,6 @@
 Imports Host
 
-' Job 1 (load into the host) and job 10 (module update), through the host stand-in's loader.
+' The load into the host and the module update, through the host stand-in's loader.
 Public Class LoadTests
     <Fact>
     Public Sub BothMenusRegisterTheirEntries()

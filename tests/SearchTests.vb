@@ -3,7 +3,7 @@ Imports Syvoza.slBase.defs
 Imports Syvoza.slCommun
 Imports Syvoza.slConnect.defs
 
-' Jobs 3, 4 and 5: the search forms on frmBaseRech (gift cheques, till missed sales, missed sales report).
+' The search forms on frmBaseRech (gift cheques, till missed sales, missed sales report).
 Public Class SearchTests
 
     ' Stores 1, 2 and suppliers 10, 11 (one FournMag table); sellers 1 (store 1) and 2 (store 2).
